@@ -1,0 +1,85 @@
+''' <summary>
+''' Device wrapper that owns its Protocol. Disposing the Meter disposes that Protocol.
+''' </summary>
+Public Class Meter
+
+    Implements IDisposable,
+               IDevice
+
+
+#Region " Properties "
+
+    Public Const ProductID As Integer = 130
+
+    Public Property Protocol As Communication.Protocol Implements IDevice.Protocol
+
+    Private _Information As IDeviceInformation
+
+    Public Property DeviceInformation As IDeviceInformation Implements IDevice.DeviceInformation
+        Get
+            Return _Information
+        End Get
+        Set(value As IDeviceInformation)
+            _Information = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' A Meter without a Protocol reads as offline instead of throwing.
+    ''' </summary>
+    Public ReadOnly Property IsOnline As Boolean
+
+        Get
+
+            If Protocol Is Nothing Then
+                Return False
+            End If
+
+            Return Protocol.IsOnline
+
+        End Get
+
+    End Property
+
+#End Region
+
+#Region " Constructor "
+
+    Public Sub New()
+
+        Me.Protocol = New Communication.Protocol
+
+    End Sub
+
+#End Region
+
+#Region " IDisposable Support "
+
+    Private disposedValue As Boolean
+
+    'IDisposable
+    Protected Overridable Sub Dispose(disposing As Boolean)
+
+        ' The Protocol is disposed at most once. Later calls do nothing.
+        If Not Me.disposedValue Then
+            If disposing Then
+                Me.Protocol.Dispose()
+            End If
+        End If
+
+        Me.disposedValue = True
+
+    End Sub
+
+    ' IDisposable
+    Public Sub Dispose() Implements IDisposable.Dispose
+
+        ' Do not change this code.  Put cleanup code in Dispose(disposing As Boolean) above.
+        Dispose(True)
+        GC.SuppressFinalize(Me)
+
+    End Sub
+
+#End Region
+
+End Class
