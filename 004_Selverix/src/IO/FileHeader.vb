@@ -109,7 +109,7 @@ Public Class FileHeader
         Return FileHeaderComparedResult.Identity
     End Function
 
-    Public Shared Function Read(ByVal r As BinaryReader) As FileHeader
+    Public Shared Function Read(ByVal r As System.IO.BinaryReader) As FileHeader
         Dim h As New FileHeader
         Try
             ' Reads in the same order Write writes. ReadBytes returns fewer than 16 bytes at end

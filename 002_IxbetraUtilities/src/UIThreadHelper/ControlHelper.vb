@@ -1,0 +1,18 @@
+Imports System.Runtime.CompilerServices
+
+Namespace Global.Ixbetra.UIThreadHelper
+    Public Module ControlHelper
+        ''' <summary>
+        ''' Runs action on the thread that owns control: through Invoke when called from another
+        ''' thread, else directly.
+        ''' </summary>
+        <Extension()>
+        Public Sub UIThread(ByVal control As Control, ByVal action As Action)
+            If control.InvokeRequired Then
+                control.Invoke(action)
+            Else
+                action()
+            End If
+        End Sub
+    End Module
+End Namespace

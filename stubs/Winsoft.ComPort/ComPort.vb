@@ -1,0 +1,190 @@
+' STAND-IN for the third-party serial port component Winsoft.ComPort, which no registry serves.
+' It carries the bytes over loopback TCP to the meter stand-in (stubs/MeterStandIn). Which COM
+' names exist, and the address each goes to, is set by environment variables such as
+' COM3=127.0.0.1:47003. Only the members that the project calls are here.
+Imports System.Net.Sockets
+Imports System.Threading
+
+Namespace Global.Winsoft.ComPort
+    Public Enum Parity
+        None
+        Odd
+        Even
+        Mark
+        Space
+    End Enum
+    Public Enum DataBits
+        Bits4
+        Bits5
+        Bits6
+        Bits7
+        Bits8
+    End Enum
+    Public Enum StopBits
+        One
+        OneAndHalf
+        Two
+    End Enum
+    Public Enum DtrControl
+        Disable
+        Enable
+        Handshake
+    End Enum
+    Public Enum RtsControl
+        Disable
+        Enable
+        Handshake
+        Toggle
+    End Enum
+    Public Enum XOnXOffControl
+        Disable
+        Enable
+    End Enum
+
+    Public Class FlowControlSettings
+        Public Property Dtr As DtrControl
+        Public Property Rts As RtsControl
+        Public Property XOnXOff As XOnXOffControl
+    End Class
+
+    Public Class ComPort : Implements IDisposable
+        Public Property DeviceName As String = ""
+        Public Property BaudRate As Integer
+        Public Property Parity As Parity
+        Public Property DataBits As DataBits
+        Public Property StopBits As StopBits
+        Public ReadOnly Property FlowControl As New FlowControlSettings
+
+        Public Event RxChar As EventHandler
+        Public Event Closed As EventHandler
+
+        Private _Client As TcpClient
+        Private _Context As SynchronizationContext
+        Private ReadOnly _Input As New List(Of Byte)
+        Private ReadOnly _Lock As New Object
+
+        Public ReadOnly Property Active As Boolean
+            Get
+                Return _Client IsNot Nothing
+            End Get
+        End Property
+
+        ''' <summary>The configured COM names (environment variables COMn=host:port).</summary>
+        Public Shared Function ConfiguredPorts() As Dictionary(Of String, String)
+            Dim ports As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+            For Each entry As DictionaryEntry In Environment.GetEnvironmentVariables()
+                Dim name = CStr(entry.Key)
+                If Text.RegularExpressions.Regex.IsMatch(name, "^COM\d+$", Text.RegularExpressions.RegexOptions.IgnoreCase) Then
+                    ports(name.ToUpperInvariant()) = CStr(entry.Value)
+                End If
+            Next
+            Return ports
+        End Function
+
+        Private Shared Function Connect(ByVal address As String) As TcpClient
+            Dim parts = address.Split(":"c)
+            Dim client As New TcpClient
+            Try
+                If Not client.ConnectAsync(parts(0), CInt(parts(1))).Wait(1000) Then Throw New TimeoutException()
+                client.NoDelay = True
+                Return client
+            Catch
+                client.Close()
+                Return Nothing
+            End Try
+        End Function
+
+        ''' <summary>The configured COM names whose meter stand-in answers now.</summary>
+        Public Shared Function AnsweringPorts() As String()
+            Dim names As New List(Of String)
+            For Each port In ConfiguredPorts()
+                Dim client = Connect(port.Value)
+                If client IsNot Nothing Then
+                    names.Add(port.Key)
+                    client.Close()
+                End If
+            Next
+            names.Sort()
+            Return names.ToArray()
+        End Function
+
+        Public Sub Open()
+            If Active Then Exit Sub
+            Dim name = DeviceName.Substring(DeviceName.LastIndexOf("\"c) + 1)
+            Dim address As String = Nothing
+            If Not ConfiguredPorts().TryGetValue(name, address) Then Throw New IO.IOException("No such port: " & name)
+            Dim client = Connect(address)
+            If client Is Nothing Then Throw New IO.IOException("Nothing answers at " & name)
+            _Context = SynchronizationContext.Current
+            SyncLock _Lock
+                _Input.Clear()
+            End SyncLock
+            _Client = client
+            Dim reader As New Thread(Sub() ReadLoop(client)) With {.IsBackground = True}
+            reader.Start()
+        End Sub
+
+        Private Sub ReadLoop(ByVal client As TcpClient)
+            Dim buffer(255) As Byte
+            Try
+                Dim stream = client.GetStream()
+                Do
+                    Dim n = stream.Read(buffer, 0, buffer.Length)
+                    If n <= 0 Then Exit Do
+                    SyncLock _Lock
+                        _Input.AddRange(buffer.Take(n))
+                    End SyncLock
+                    Raise(Sub() RaiseEvent RxChar(Me, EventArgs.Empty))
+                Loop
+            Catch
+            End Try
+            ' The meter went away unless this port was closed on purpose.
+            If Object.ReferenceEquals(_Client, client) Then
+                _Client = Nothing
+                client.Close()
+                Raise(Sub() RaiseEvent Closed(Me, EventArgs.Empty))
+            End If
+        End Sub
+
+        Private Sub Raise(ByVal action As Action)
+            If _Context IsNot Nothing Then
+                _Context.Post(Sub(state) action(), Nothing)
+            Else
+                action()
+            End If
+        End Sub
+
+        Public Sub Close()
+            Dim client = _Client
+            _Client = Nothing
+            If client IsNot Nothing Then client.Close()
+        End Sub
+
+        Public ReadOnly Property InputCount As Integer
+            Get
+                If Not Active Then Throw New InvalidOperationException("Port closed")
+                SyncLock _Lock
+                    Return _Input.Count
+                End SyncLock
+            End Get
+        End Property
+
+        Public Function ReadBytes(ByVal count As Integer) As Byte()
+            SyncLock _Lock
+                count = Math.Min(count, _Input.Count)
+                Dim result = _Input.GetRange(0, count).ToArray()
+                _Input.RemoveRange(0, count)
+                Return result
+            End SyncLock
+        End Function
+
+        Public Sub WriteBytes(ByVal bytes As Byte())
+            If Not Active Then Throw New InvalidOperationException("Port closed")
+            _Client.GetStream().Write(bytes, 0, bytes.Length)
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Close()
+        End Sub
+    End Class
+End Namespace
