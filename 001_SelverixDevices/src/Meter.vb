@@ -11,7 +11,13 @@ Public Class Meter
 
     Public Const ProductID As Integer = 130
 
-    Public Property Protocol As Communication.Protocol Implements IDevice.Protocol
+    Public Property Protocol As Communication.Protocol
+
+    Private ReadOnly Property DeviceProtocol As Selverix.Communication.IProtocol Implements IDevice.Protocol
+        Get
+            Return Protocol
+        End Get
+    End Property
 
     Private _Information As IDeviceInformation
 

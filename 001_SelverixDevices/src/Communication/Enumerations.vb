@@ -33,4 +33,32 @@ Namespace Communication
 		SetAutoRecordSettings = &H43 'C
 		SendKeyStatus = &H4B 'K
 	End Enum
+
+	''' <summary>
+	''' The command of a received packet. A reply carries the command byte of its request; the
+	''' last three are reports that no command byte here carries.
+	''' </summary>
+	Public Enum ResponseCommand
+		GetNowMeasurement = RequestCommand.QueryNowMeasurement
+		GetDisplayData = RequestCommand.QueryDisplayImageData
+		ControlQuietMode = RequestCommand.EnterExitQuietMode
+		GetDeviceInformation = RequestCommand.RetrieveDeviceInformation
+		GetDeviceDateTime = RequestCommand.GetDeviceDateTime
+		SetDeviceDateTime = RequestCommand.SetDeviceDateTime
+		EraseMeasurements = RequestCommand.EraseMeasurements
+		ReadMeasurements = RequestCommand.ReadMeasurements
+		SaveMeasurements = RequestCommand.SaveMeasurements
+		GetAlarmSetting = RequestCommand.GetAlarmSettings
+		SetAlarmSetting = RequestCommand.SetAlarmSettings
+		GetOffsetSetting = RequestCommand.GetOffsetSettings
+		SetOffsetSetting = RequestCommand.SetOffsetSettings
+		GetAutoRecordSetting = RequestCommand.GetAutoRecordSettings
+		SetAutoRecordSetting = RequestCommand.SetAutoRecordSettings
+		SendKeyStatus = RequestCommand.SendKeyStatus
+		ReportNowMeasurement = RequestCommand.ReportNowMeasurement
+		ReportDisplayData = RequestCommand.ReportDisplayImageData
+		ReportUserKeyCode = &H100
+		SendDeviceInformation = &H101
+		ReportReceiveError = &H102
+	End Enum
 End Namespace

@@ -292,7 +292,7 @@ Public Class MeasuredDataset
     ''' <summary>
     ''' Blank lines are skipped. At end of stream this returns Nothing.
     ''' </summary>
-    Public Shared Function Read(r As IO.StreamReader) As MeasuredDataset
+    Public Shared Function Read(r As System.IO.StreamReader) As MeasuredDataset
 
         Try
 
@@ -356,7 +356,7 @@ Public Class MeasuredDataset
 
                 ' Short date plus 24-hour time in the current culture. This is the form Read
                 ' parses back with CDate.
-                DirectCast(w, IO.StreamWriter).WriteLine("{0:d} {0:HH:mm:ss}" &
+                DirectCast(w, System.IO.StreamWriter).WriteLine("{0:d} {0:HH:mm:ss}" &
                                                          ",{1}" &
                                                          ",{2}",
                                                          DateTime,
@@ -366,7 +366,7 @@ Public Class MeasuredDataset
 
             Else
 
-                DirectCast(w, IO.StreamWriter).WriteLine("{0:d} {0:HH:mm:ss}" &
+                DirectCast(w, System.IO.StreamWriter).WriteLine("{0:d} {0:HH:mm:ss}" &
                                                          ",{1}" &
                                                          ",{2}" &
                                                          ",{3}" &

@@ -389,7 +389,7 @@ Public Class Protocol
         End If
     End Sub
     Private Sub Response_ReceiveRequest(ByVal sender As Object, ByVal e As System.EventArgs)
-        OnReceivedRequest(DirectCast(_Response.Clone()(Nothing), Responses.Response))
+        OnReceivedRequest(DirectCast(_Response.Clone(), Responses.Response))
     End Sub
 
     Public ReadOnly Property IsWaitingResponse As Boolean

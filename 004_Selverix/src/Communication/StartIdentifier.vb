@@ -20,5 +20,10 @@ Namespace Communication
         ''' Cancel
         ''' </summary>
         CAN = &H18
+        ''' <summary>
+        ''' A request or a device's own report (sent as SOH).
+        ''' </summary>
+        Command = SOH
+        Cancel = CAN
     End Enum
 End Namespace

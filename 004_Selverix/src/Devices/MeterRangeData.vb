@@ -10,6 +10,7 @@ Namespace Devices
                        ByVal measurementRange() As Range(Of Double), _
                        ByVal decimalPlaces As Integer, _
                        ByVal prefix As Integer)
+            Me.MeterRange = meterRange
             Me.Name = name
             ' Spaces are removed and letters lowered, so "DC Volt" gives "dcvolt". A name of
             ' Nothing throws here.

@@ -82,6 +82,12 @@ Namespace Measurements.Temperature
 		Public Shared Function ToProtocol(ByVal value As Double) As Integer
 			Return Properties.ToProtocol(value, TemperatureValue.DecimalPlace, 0)
 		End Function
+		''' <summary>
+		''' This value in °C, as the protocol carries it.
+		''' </summary>
+		Public Function ToProtocol() As Integer
+			Return ToProtocol(Me.Value(0))
+		End Function
 		Public Shared Function FromProtocol(ByVal valuePF As Integer) As Double
 			Return Properties.FromProtocol(valuePF, TemperatureValue.DecimalPlace, 0)
 		End Function

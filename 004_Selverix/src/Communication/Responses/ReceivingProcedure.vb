@@ -1,6 +1,8 @@
 Namespace Communication.Responses
     ''' <summary>
     ''' Response's default sequence omits Message; message bytes are collected during the CRC step.
+    ''' The Lf steps are those of packets without an ID byte; each is handled as the step it names,
+    ''' and LfMessage, like CRC, collects the message and then checks the CRC.
     ''' </summary>
     Public Enum ReceivingProcedure
         StartIdentifier
@@ -9,5 +11,9 @@ Namespace Communication.Responses
         Length
         Message
         CRC
+        LfStartIdentifier = StartIdentifier
+        LfCommand = Command
+        LfMessageLength = Length
+        LfMessage = CRC
     End Enum
 End Namespace
