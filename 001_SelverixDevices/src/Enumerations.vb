@@ -10,3 +10,9 @@ Public Enum DeviceBattery
 	Low
 	Normal
 End Enum
+''' <summary>
+''' NONE (0) sets no item limit: a reader given it reads to the end.
+''' </summary>
+Public Enum DeviceStatus
+	NONE = 0
+End Enum

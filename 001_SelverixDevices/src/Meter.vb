@@ -21,6 +21,18 @@ Public Class Meter
 
     Private _Information As IDeviceInformation
 
+    ''' <summary>
+    ''' The meter's own device information, with its input kind.
+    ''' </summary>
+    Public Property Information As DeviceInformation
+        Get
+            Return DirectCast(_Information, DeviceInformation)
+        End Get
+        Set(value As DeviceInformation)
+            _Information = value
+        End Set
+    End Property
+
     Public Property DeviceInformation As IDeviceInformation Implements IDevice.DeviceInformation
         Get
             Return _Information

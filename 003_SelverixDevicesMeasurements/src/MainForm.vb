@@ -90,10 +90,10 @@ Partial Public Class MainForm
         Dim COMPortStatusColor As Color
         Dim COMPortStatus As String = ""
         Select Case Meter.Protocol.CommunicationStatus
-            Case CommunicationStatus.Close
+            Case CommunicationStatus.Offline
                 COMPortStatus = "No COM"
                 COMPortStatusColor = Color.Red
-            Case CommunicationStatus.Open
+            Case CommunicationStatus.Online
                 COMPortStatus = Meter.Protocol.PortName
                 COMPortStatusColor = Color.Black
         End Select
@@ -302,7 +302,7 @@ Partial Public Class MainForm
         ' KeysPanel_Paint reads them.
         ReDim ButtonImage(6)
         For i As Integer = 0 To 6
-            ButtonImage(i) = Selverix.Devices.Button.GetButtonImage(MeterButtonText(i), KeysPanel.Font, Color.Black, MeterButtonLocation(i).X, MeterButtonLocation(i).Y, MeterButtonSize.Width, MeterButtonSize.Height, ButtonStyle.None)
+            ButtonImage(i) = Selverix.Devices.Button.GetButtonImage(MeterButtonText(i), KeysPanel.Font, Color.Black, MeterButtonLocation(i).X, MeterButtonLocation(i).Y, MeterButtonSize.Width, MeterButtonSize.Height, ButtonStyle.WindowsStandard)
         Next
         MeterButton = New Selverix.Devices.Button(KeysPanel, ButtonImage)
 
@@ -421,7 +421,7 @@ Partial Public Class MainForm
     Private Sub Protocol_Offline(ByVal sender As Object, ByVal e As EventArgs)
         ControlHelper.UIThread(Me,
                          Sub()
-                             MonitoredPorts = IO.Ports.SerialPort.GetPortNames
+                             MonitoredPorts = System.IO.Ports.SerialPort.GetPortNames
 
                              QueryNowMeasurementTimer.Stop()
 
@@ -449,7 +449,7 @@ Partial Public Class MainForm
     ''' the Protocol that raised the event.
     ''' </summary>
     Private Sub Protocol_ReceiveReport(ByVal sender As Object, ByVal e As Selverix.Communication.Responses.ResponseEventArgs)
-        DirectCast(sender, Selverix.Devices.Communication.Protocol).SendRequest(New SetQuietModeRequest(QuietMode.Quiet))
+        DirectCast(sender, Selverix.Devices.Communication.Protocol).SendRequest(New SetQuietModeRequest(QuietMode.Enter))
     End Sub
     ''' <summary>
     ''' Only a Useful dataset updates the status bar, and the time shown is the PC clock, not the
@@ -457,7 +457,7 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub Protocol_ResponseNowMeasurement(ByVal sender As Object, ByVal e As Selverix.Communication.Responses.ResponseEventArgs)
         ControlHelper.UIThread(Me, Sub()
-                                       Dim now_data As MeasuredDataset = DirectCast(DirectCast(e.Response, NowMeasurementResponse).NowMeasurement.Clone, MeasuredDataset)
+                                       Dim now_data As MeasuredDataset = DirectCast(DirectCast(e.Response, NowMeasurementResponse).NowDataset.Clone, MeasuredDataset)
                                        If now_data.Useful Then
                                            Me.ShowMeterDateTime(Date.Now)
                                        End If
@@ -477,7 +477,7 @@ Partial Public Class MainForm
     ''' then refreshes the log count and the Download and Erase enablement.
     ''' </summary>
     Private Sub Protocol_ResponseEraseMeasurements(ByVal sender As Object, ByVal e As Selverix.Communication.Responses.ResponseEventArgs)
-        DirectCast(sender, Selverix.Devices.Communication.Protocol).SendRequest(New Selverix.Devices.Communication.Requests.Request(RequestCommand.GetDeviceInfo))
+        DirectCast(sender, Selverix.Devices.Communication.Protocol).SendRequest(New Selverix.Devices.Communication.Requests.Request(RequestCommand.RetrieveDeviceInformation))
     End Sub
     Private Sub RemoveAllHandlers()
         RemoveHandlerFromProtocol()
@@ -553,11 +553,11 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub QueryMeterDataTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles QueryNowMeasurementTimer.Tick
         If Meter.IsOnline Then
-            If Not Meter.Protocol.IsSendingRequest(RequestCommand.GetNowMeasure) Then
-                Meter.Protocol.SendRequest(New Selverix.Devices.Communication.Requests.Request(RequestCommand.GetNowMeasure))
+            If Not Meter.Protocol.IsSendingRequest(RequestCommand.QueryNowMeasurement) Then
+                Meter.Protocol.SendRequest(New Selverix.Devices.Communication.Requests.Request(RequestCommand.QueryNowMeasurement))
             End If
-            If Not Meter.Protocol.IsSendingRequest(RequestCommand.GetDisplay) Then
-                Meter.Protocol.SendRequest(New Selverix.Devices.Communication.Requests.Request(RequestCommand.GetDisplay))
+            If Not Meter.Protocol.IsSendingRequest(RequestCommand.QueryDisplayImageData) Then
+                Meter.Protocol.SendRequest(New Selverix.Devices.Communication.Requests.Request(RequestCommand.QueryDisplayImageData))
             End If
         End If
     End Sub
@@ -671,7 +671,7 @@ Partial Public Class MainForm
 
     Private Sub EraseToolStripButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles EraseToolStripButton.Click, EraseToolStripMenuItem.Click, Erase2ToolStripMenuItem.Click
         If MsgBox(Selverix.Text.EraseWarning, MsgBoxStyle.YesNo Or MsgBoxStyle.Critical Or MsgBoxStyle.Question, Selverix.Text.Erase) = MsgBoxResult.Yes Then
-            Meter.Protocol.SendRequest(New Selverix.Devices.Communication.Requests.Request(RequestCommand.Punch_EraseMeasurement))
+            Meter.Protocol.SendRequest(New Selverix.Devices.Communication.Requests.Request(RequestCommand.EraseMeasurements))
         End If
     End Sub
 
@@ -796,7 +796,7 @@ Partial Public Class MainForm
             priorPort = My.Settings.PortName
             checkedPorts = New String() {My.Settings.PortName}
         End If
-        Connecter = New Connecter(Meter.Protocol, checkedPorts, New Selverix.Devices.Communication.Requests.Request(RequestCommand.GetDeviceInfo))
+        Connecter = New Connecter(Meter.Protocol, checkedPorts, New Selverix.Devices.Communication.Requests.Request(RequestCommand.RetrieveDeviceInformation))
         AddHandlerToConnecter()
         Connecter.Connect(priorPort)
     End Sub
@@ -814,7 +814,7 @@ Partial Public Class MainForm
         Me.Cursor = Cursors.Default
         RemoveHandlerFromConnecter()
         Connecter = Nothing
-        MonitoredPorts = IO.Ports.SerialPort.GetPortNames
+        MonitoredPorts = System.IO.Ports.SerialPort.GetPortNames
         MonitorPortTimer.Start()
         CheckToolsBAR_ALL()
         ShowStatusBAR_Message("")
@@ -859,7 +859,7 @@ Partial Public Class MainForm
     ''' {COM1, COM3} to {COM1, COM3, COM5} searches just COM5.
     ''' </summary>
     Private Sub MonitorPortTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles MonitorPortTimer.Tick
-        Dim PresentPorts() As String = IO.Ports.SerialPort.GetPortNames
+        Dim PresentPorts() As String = System.IO.Ports.SerialPort.GetPortNames
         If Meter.Protocol.IsPortOpened Then
             If Array.IndexOf(Of String)(PresentPorts, Meter.Protocol.PortName) < 0 Then
                 Meter.Protocol.ClosePort()

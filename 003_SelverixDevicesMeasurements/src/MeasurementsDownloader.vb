@@ -15,7 +15,7 @@ Public Class MeasurementsDownloader
 #End Region
 
 #Region "命令"
-    Private _DeviceInformationRequest As New Request(RequestCommand.READ_TEMP_LOG_TOTAL_SAVED)
+    Private _DeviceInformationRequest As New Request(RequestCommand.RetrieveDeviceInformation)
     Protected Overrides ReadOnly Property DeviceInformationRequest() As Selverix.Communication.Requests.Request
         Get
             Return _DeviceInformationRequest

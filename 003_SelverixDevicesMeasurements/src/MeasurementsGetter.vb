@@ -1,14 +1,14 @@
 Public NotInheritable Class MeasurementsGetter
 
 #Region "参照"
-    Public Shared Property MeasurementsListForm() As Global.MeasurementsListForm
+    Public Shared Property MeasurementsListForm() As MeasurementsListForm
 
     Public Shared Sub InitMeasurementsListForm()
         ' A form that was closed is cleared or disposed, so a fresh window is built and its close
         ' handler attached.
         If MeasurementsListForm Is Nothing OrElse _
         MeasurementsListForm.IsDisposed Then
-            MeasurementsListForm = New Global.MeasurementsListForm()
+            MeasurementsListForm = New MeasurementsListForm()
             AddHandlerToMeasurementsListForm()
         End If
     End Sub

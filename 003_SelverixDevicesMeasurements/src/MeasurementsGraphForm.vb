@@ -11,7 +11,7 @@ Partial Public Class MeasurementsGraphForm
     ''' Decides whether the T2 series and the legend are drawn. With the default T2, both probes are
     ''' plotted.
     ''' </summary>
-    Private _MeterInput As DeviceInput = DeviceInput.T2
+    Private _MeterInput As DeviceInput = DeviceInput.Dual
     Public Property MeterInput() As DeviceInput
         Get
             Return _MeterInput
@@ -118,7 +118,7 @@ Partial Public Class MeasurementsGraphForm
             ' same setting.
             t1s(i) = datasets(i).T1.Value.Value(My.Settings.Unit)
             ' T2 is read only for two-probe meters. Otherwise t2s stays zero and is never plotted.
-            If MeterInput = DeviceInput.T2 Then
+            If MeterInput = DeviceInput.Dual Then
                 t2s(i) = datasets(i).T2.Value.Value(My.Settings.Unit)
             End If
         Next
@@ -141,7 +141,7 @@ Partial Public Class MeasurementsGraphForm
 
         MeasurementsPlot.PlotSurface.SmoothingMode = Drawing.Drawing2D.SmoothingMode.AntiAlias
 
-        If MeterInput = DeviceInput.T2 Then
+        If MeterInput = DeviceInput.Dual Then
             MeasurementsPlot.PlotSurface.Legend = New NPlot.Legend
             MeasurementsPlot.PlotSurface.Legend.AttachTo(NPlot.XAxisPosition.Top, NPlot.YAxisPosition.Left)
             MeasurementsPlot.PlotSurface.Legend.HorizontalEdgePlacement = NPlot.Legend.Placement.Outside
@@ -154,7 +154,7 @@ Partial Public Class MeasurementsGraphForm
 
         ' Labels are set only when there are two series, so a single-probe chart gets no legend
         ' entry.
-        If MeterInput = DeviceInput.T2 Then
+        If MeterInput = DeviceInput.Dual Then
             t1plot.Label = "T1"
         End If
 
@@ -162,7 +162,7 @@ Partial Public Class MeasurementsGraphForm
         t1plot.Pen.Width = 1
 
         MeasurementsPlot.PlotSurface.Add(t1plot, NPlot.XAxisPosition.Bottom, NPlot.YAxisPosition.Left, True, True, minDateTime, maxDateTime, minMeasurementScale, maxMeasurementScale, 0)
-        If MeterInput = DeviceInput.T2 Then
+        If MeterInput = DeviceInput.Dual Then
             Dim t2plot As New NPlot.Plots.LinePlot(t2, dateTime)
 
             t2plot.Label = "T2"
@@ -233,7 +233,7 @@ Partial Public Class MeasurementsGraphForm
             Dim newMeasurement As MeasuredDataset
             ' Stores a clone rather than the protocol's own instance. Only the latest reading
             ' before each tick is kept, and it is stamped with local arrival time.
-            newMeasurement = CType(CType(.NowMeasurement, ICloneable).Clone, MeasuredDataset)
+            newMeasurement = CType(CType(.NowDataset, ICloneable).Clone, MeasuredDataset)
 
             If newMeasurement.Useful AndAlso RealtimeGraphTimer.Enabled Then
                 Me.NewRealtimeMeasurement = newMeasurement

@@ -125,7 +125,7 @@ Public Class MeasurementsListForm
     End Enum
     Public Property DataSource As String
 
-    Private _MeterInput As DeviceInput = DeviceInput.DualInput
+    Private _MeterInput As DeviceInput = DeviceInput.Dual
     Public Property MeterInput As DeviceInput
         Get
             Return _MeterInput
@@ -163,10 +163,10 @@ Public Class MeasurementsListForm
                 dataset.T2.ToUseless()
             Next
 
-            Initialize(DeviceInput.SingleInput)
+            Initialize(DeviceInput.[Single])
 
         Else
-            Initialize(DeviceInput.DualInput)
+            Initialize(DeviceInput.Dual)
         End If
 
         Measurements = datasets
@@ -206,7 +206,7 @@ Public Class MeasurementsListForm
             Dim names() As String
             Dim total_member As Object
 
-            If input = DeviceInput.SingleInput Then
+            If input = DeviceInput.[Single] Then
                 total_member = ListColumn.TotalMemberBySingleInput
                 names = ListColumnNameBySingleInput
             Else
@@ -297,7 +297,7 @@ Public Class MeasurementsListForm
             If ListItemSortOrder = SortOrder.Descending Then index = .Count - index - 1
             With .Item(index)
 
-                If MeterInput = DeviceInput.SingleInput Then
+                If MeterInput = DeviceInput.[Single] Then
                     ' Values are built in ListColumn order. Each column's tag picks its value, so
                     ' reordered columns still show the right data. The first column always shows
                     ' the item number.

@@ -175,7 +175,7 @@ Partial Class OptionsForm
         Me.RealTimeGraphYScaleMaxNumericUpDown.Maximum = New Decimal(New Integer() {9999, 0, 0, 65536})
         Me.RealTimeGraphYScaleMaxNumericUpDown.Minimum = New Decimal(New Integer() {9999, 0, 0, -2147418112})
         Me.RealTimeGraphYScaleMaxNumericUpDown.Name = "RealTimeGraphYScaleMaxNumericUpDown"
-        Me.RealTimeGraphYScaleMaxNumericUpDown.Unit = Selverix.Devices.Communication.TemperatureUnit.Celsius
+        Me.RealTimeGraphYScaleMaxNumericUpDown.Unit = Selverix.Devices.Measurements.Temperature.TemperatureUnit.Celsius
         Me.RealTimeGraphYScaleMaxNumericUpDown.Value = New Decimal(New Integer() {9999, 0, 0, 65536})
         '
         'RealtimeGraphYScaleMinNumericUpDown
@@ -186,7 +186,7 @@ Partial Class OptionsForm
         Me.RealtimeGraphYScaleMinNumericUpDown.Maximum = New Decimal(New Integer() {9999, 0, 0, 65536})
         Me.RealtimeGraphYScaleMinNumericUpDown.Minimum = New Decimal(New Integer() {9999, 0, 0, -2147418112})
         Me.RealtimeGraphYScaleMinNumericUpDown.Name = "RealtimeGraphYScaleMinNumericUpDown"
-        Me.RealtimeGraphYScaleMinNumericUpDown.Unit = Selverix.Devices.Communication.TemperatureUnit.Celsius
+        Me.RealtimeGraphYScaleMinNumericUpDown.Unit = Selverix.Devices.Measurements.Temperature.TemperatureUnit.Celsius
         '
         'RealtimeGraphYScaleMaxLabel
         '
@@ -324,7 +324,7 @@ Partial Class OptionsForm
         Me.LogGraphYScaleMaxNumericUpDown.Maximum = New Decimal(New Integer() {9999, 0, 0, 65536})
         Me.LogGraphYScaleMaxNumericUpDown.Minimum = New Decimal(New Integer() {9999, 0, 0, -2147418112})
         Me.LogGraphYScaleMaxNumericUpDown.Name = "LogGraphYScaleMaxNumericUpDown"
-        Me.LogGraphYScaleMaxNumericUpDown.Unit = Selverix.Devices.Communication.TemperatureUnit.Celsius
+        Me.LogGraphYScaleMaxNumericUpDown.Unit = Selverix.Devices.Measurements.Temperature.TemperatureUnit.Celsius
         Me.LogGraphYScaleMaxNumericUpDown.Value = New Decimal(New Integer() {9999, 0, 0, 65536})
         '
         'LogGraphYScaleMinNumericUpDown
@@ -335,7 +335,7 @@ Partial Class OptionsForm
         Me.LogGraphYScaleMinNumericUpDown.Maximum = New Decimal(New Integer() {9999, 0, 0, 65536})
         Me.LogGraphYScaleMinNumericUpDown.Minimum = New Decimal(New Integer() {9999, 0, 0, -2147418112})
         Me.LogGraphYScaleMinNumericUpDown.Name = "LogGraphYScaleMinNumericUpDown"
-        Me.LogGraphYScaleMinNumericUpDown.Unit = Selverix.Devices.Communication.TemperatureUnit.Celsius
+        Me.LogGraphYScaleMinNumericUpDown.Unit = Selverix.Devices.Measurements.Temperature.TemperatureUnit.Celsius
         '
         'LogGraphYScaleMaxLabel
         '
@@ -430,7 +430,7 @@ Partial Class OptionsForm
         resources.ApplyResources(Me.T2OffsetNumericUpDown, "T2OffsetNumericUpDown")
         Me.T2OffsetNumericUpDown.Maximum = New Decimal(New Integer() {9999, 0, 0, 65536})
         Me.T2OffsetNumericUpDown.Name = "T2OffsetNumericUpDown"
-        Me.T2OffsetNumericUpDown.Unit = Selverix.Devices.Communication.TemperatureUnit.Celsius
+        Me.T2OffsetNumericUpDown.Unit = Selverix.Devices.Measurements.Temperature.TemperatureUnit.Celsius
         '
         'T1OffsetGroupBox
         '
@@ -452,7 +452,7 @@ Partial Class OptionsForm
         resources.ApplyResources(Me.T1OffsetNumericUpDown, "T1OffsetNumericUpDown")
         Me.T1OffsetNumericUpDown.Maximum = New Decimal(New Integer() {9999, 0, 0, 65536})
         Me.T1OffsetNumericUpDown.Name = "T1OffsetNumericUpDown"
-        Me.T1OffsetNumericUpDown.Unit = Selverix.Devices.Communication.TemperatureUnit.Celsius
+        Me.T1OffsetNumericUpDown.Unit = Selverix.Devices.Measurements.Temperature.TemperatureUnit.Celsius
         '
         'AlarmGroupBox
         '
@@ -484,7 +484,7 @@ Partial Class OptionsForm
         resources.ApplyResources(Me.T2LowAlarmNumericUpDown, "T2LowAlarmNumericUpDown")
         Me.T2LowAlarmNumericUpDown.Maximum = New Decimal(New Integer() {9999, 0, 0, 65536})
         Me.T2LowAlarmNumericUpDown.Name = "T2LowAlarmNumericUpDown"
-        Me.T2LowAlarmNumericUpDown.Unit = Selverix.Devices.Communication.TemperatureUnit.Celsius
+        Me.T2LowAlarmNumericUpDown.Unit = Selverix.Devices.Measurements.Temperature.TemperatureUnit.Celsius
         '
         'T2LowAlarmLabel
         '
@@ -498,7 +498,7 @@ Partial Class OptionsForm
         resources.ApplyResources(Me.T2HighAlarmNumericUpDown, "T2HighAlarmNumericUpDown")
         Me.T2HighAlarmNumericUpDown.Maximum = New Decimal(New Integer() {9999, 0, 0, 65536})
         Me.T2HighAlarmNumericUpDown.Name = "T2HighAlarmNumericUpDown"
-        Me.T2HighAlarmNumericUpDown.Unit = Selverix.Devices.Communication.TemperatureUnit.Celsius
+        Me.T2HighAlarmNumericUpDown.Unit = Selverix.Devices.Measurements.Temperature.TemperatureUnit.Celsius
         '
         'T1AlarmGroupBox
         '
@@ -522,7 +522,7 @@ Partial Class OptionsForm
         resources.ApplyResources(Me.T1LowAlarmNumericUpDown, "T1LowAlarmNumericUpDown")
         Me.T1LowAlarmNumericUpDown.Maximum = New Decimal(New Integer() {9999, 0, 0, 65536})
         Me.T1LowAlarmNumericUpDown.Name = "T1LowAlarmNumericUpDown"
-        Me.T1LowAlarmNumericUpDown.Unit = Selverix.Devices.Communication.TemperatureUnit.Celsius
+        Me.T1LowAlarmNumericUpDown.Unit = Selverix.Devices.Measurements.Temperature.TemperatureUnit.Celsius
         '
         'T1LowAlarmLabel
         '
@@ -536,7 +536,7 @@ Partial Class OptionsForm
         resources.ApplyResources(Me.T1HighAlarmNumericUpDown, "T1HighAlarmNumericUpDown")
         Me.T1HighAlarmNumericUpDown.Maximum = New Decimal(New Integer() {9999, 0, 0, 65536})
         Me.T1HighAlarmNumericUpDown.Name = "T1HighAlarmNumericUpDown"
-        Me.T1HighAlarmNumericUpDown.Unit = Selverix.Devices.Communication.TemperatureUnit.Celsius
+        Me.T1HighAlarmNumericUpDown.Unit = Selverix.Devices.Measurements.Temperature.TemperatureUnit.Celsius
         '
         'MeterAutoLoggingCheckBox
         '

@@ -132,9 +132,9 @@ Partial Public Class OptionsForm
 
 #Region "ChangeInput"
     Private Sub ChangeInput()
-        ' T2 controls are shown offline and for two-point meters, and hidden only when an online
+        ' T2 controls are shown offline and for dual-input meters, and hidden only when an online
         ' meter reports another input type.
-        Dim isVisible = Not (Me.IsOnline AndAlso Me.CurrentMeter.Information.Input <> DeviceInput.TwoPointsCalibrated)
+        Dim isVisible = Not (Me.IsOnline AndAlso Me.CurrentMeter.Information.Input <> DeviceInput.Dual)
 
 
         Me.T2AlarmGroupBox.Visible = isVisible
@@ -157,8 +157,8 @@ Partial Public Class OptionsForm
         Me.RealtimeGraphYScaleMinLabel.Text = Me.LogGraphYScaleMinLabel.Text
         Me.RealtimeGraphYScaleMaxLabel.Text = Me.LogGraphYScaleMaxLabel.Text
 
-        ' A meter with Calibrated input has a single channel, so its labels drop the T1 prefix.
-        If (Me.IsOnline AndAlso Me.CurrentMeter.Information.Input = DeviceInput.Calibrated) Then
+        ' A single-input meter has one channel, so its labels drop the T1 prefix.
+        If (Me.IsOnline AndAlso Me.CurrentMeter.Information.Input = DeviceInput.[Single]) Then
             t1Name = ""
             t1UnitName = "Temperature"
         Else
@@ -327,7 +327,7 @@ Partial Public Class OptionsForm
                 Case MeterSetup.Alarm
                     RemoveHandler Me.Protocol.ResponseGetAlarmSetting, AddressOf Me.Protocol_ResponseGetAlarm
                     AddHandler Me.Protocol.ResponseGetAlarmSetting, AddressOf Me.Protocol_ResponseGetAlarm
-                    Me.Protocol.SendRequest(New Request(RequestCommand.GetAlarmSetting))
+                    Me.Protocol.SendRequest(New Request(RequestCommand.GetAlarmSettings))
                     Return step_
 
                 Case MeterSetup.Offset
@@ -343,7 +343,7 @@ Partial Public Class OptionsForm
                 Case MeterSetup.AutoRecord
                     RemoveHandler Me.Protocol.ResponseGetAutoRecord, AddressOf Me.Protocol_ResponseGetMeterAutoRecord
                     AddHandler Me.Protocol.ResponseGetAutoRecord, AddressOf Me.Protocol_ResponseGetMeterAutoRecord
-                    Me.Protocol.SendRequest(New Request(RequestCommand.GetAutoRecordSetting))
+                    Me.Protocol.SendRequest(New Request(RequestCommand.GetAutoRecordSettings))
                     Return step_
 
 
@@ -645,9 +645,9 @@ NextStep:
                 Return
             End If
 
-            If (Me.Protocol.IsSendingRequest(RequestCommand.GetDateTime)) Then Return
+            If (Me.Protocol.IsSendingRequest(RequestCommand.GetDeviceDateTime)) Then Return
 
-            Me.Protocol.SendRequest(New Request(RequestCommand.GetDateTime))
+            Me.Protocol.SendRequest(New Request(RequestCommand.GetDeviceDateTime))
 
         End If
     End Sub
@@ -666,8 +666,8 @@ NextStep:
 
         ' When sync is turned off, the meter time is requested at once instead of waiting for the
         ' next tick.
-        If (Not Me.SynchronizeWithComputerTimeCheckBox.Checked AndAlso Not Me.Protocol.IsSendingRequest(RequestCommand.GetDateTime)) Then
-            Me.Protocol.SendRequest(New Request(RequestCommand.GetDateTime))
+        If (Not Me.SynchronizeWithComputerTimeCheckBox.Checked AndAlso Not Me.Protocol.IsSendingRequest(RequestCommand.GetDeviceDateTime)) Then
+            Me.Protocol.SendRequest(New Request(RequestCommand.GetDeviceDateTime))
         End If
         Me.ApplyButton.Enabled = Me.Changed
     End Sub

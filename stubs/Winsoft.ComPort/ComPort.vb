@@ -2,7 +2,12 @@
 ' It carries the bytes over loopback TCP to the meter stand-in (stubs/MeterStandIn). Which COM
 ' names exist, and the address each goes to, is set by environment variables such as
 ' COM3=127.0.0.1:47003. Only the members that the project calls are here.
+' It also stands in for Windows' list of serial ports: when this component is first used it
+' patches System.IO.Ports.SerialPort.GetPortNames (with Harmony) to return the configured COM
+' names whose meter stand-in answers at that moment; Mono on Linux would list /dev/tty paths.
+Imports System.Net
 Imports System.Net.Sockets
+Imports System.Reflection
 Imports System.Threading
 
 Namespace Global.Winsoft.ComPort
@@ -58,10 +63,34 @@ Namespace Global.Winsoft.ComPort
         Public Event RxChar As EventHandler
         Public Event Closed As EventHandler
 
+        ''' <summary>How long a port-list probe waits (a refused loopback connection fails at once).</summary>
+        Private Const ProbeTimeout As Integer = 200
+        Private Const OpenTimeout As Integer = 1000
+
         Private _Client As TcpClient
         Private _Context As SynchronizationContext
         Private ReadOnly _Input As New List(Of Byte)
         Private ReadOnly _Lock As New Object
+
+        ''' <summary>
+        ''' Patches SerialPort.GetPortNames once, when this component is first used: the program
+        ''' creates its ComPort (with its Meter) before it asks for the port list.
+        ''' </summary>
+        Shared Sub New()
+            Try
+                Dim original = GetType(IO.Ports.SerialPort).GetMethod("GetPortNames", BindingFlags.Public Or BindingFlags.Static)
+                Dim prefix = GetType(ComPort).GetMethod(NameOf(GetPortNamesPrefix), BindingFlags.NonPublic Or BindingFlags.Static)
+                Call New HarmonyLib.Harmony("Winsoft.ComPort.StandIn").Patch(original, New HarmonyLib.HarmonyMethod(prefix))
+            Catch ex As Exception
+                Console.Error.WriteLine("Winsoft.ComPort stand-in: SerialPort.GetPortNames not patched: " & ex.Message)
+            End Try
+        End Sub
+
+        ''' <summary>Runs instead of SerialPort.GetPortNames.</summary>
+        Private Shared Function GetPortNamesPrefix(ByRef __result As String()) As Boolean
+            __result = AnsweringPorts()
+            Return False
+        End Function
 
         Public ReadOnly Property Active As Boolean
             Get
@@ -81,46 +110,58 @@ Namespace Global.Winsoft.ComPort
             Return ports
         End Function
 
-        Private Shared Function Connect(ByVal address As String) As TcpClient
-            Dim parts = address.Split(":"c)
-            Dim client As New TcpClient
+        Private Shared Function Connect(ByVal address As String, ByVal timeout As Integer) As TcpClient
+            Dim client As TcpClient = Nothing
             Try
-                If Not client.ConnectAsync(parts(0), CInt(parts(1))).Wait(1000) Then Throw New TimeoutException()
+                Dim colon = address.LastIndexOf(":"c)
+                Dim host = address.Substring(0, colon).Trim()
+                Dim port = CInt(address.Substring(colon + 1))
+                Dim ip As IPAddress = Nothing
+                If IPAddress.TryParse(host, ip) Then
+                    client = New TcpClient(ip.AddressFamily)
+                    If Not client.ConnectAsync(ip, port).Wait(timeout) Then Throw New TimeoutException()
+                Else
+                    client = New TcpClient()
+                    If Not client.ConnectAsync(host, port).Wait(timeout) Then Throw New TimeoutException()
+                End If
                 client.NoDelay = True
                 Return client
             Catch
-                client.Close()
+                If client IsNot Nothing Then client.Close()
                 Return Nothing
             End Try
         End Function
 
-        ''' <summary>The configured COM names whose meter stand-in answers now.</summary>
+        ''' <summary>
+        ''' The configured COM names whose meter stand-in answers now (connect, then close at once).
+        ''' </summary>
         Public Shared Function AnsweringPorts() As String()
             Dim names As New List(Of String)
             For Each port In ConfiguredPorts()
-                Dim client = Connect(port.Value)
+                Dim client = Connect(port.Value, ProbeTimeout)
                 If client IsNot Nothing Then
                     names.Add(port.Key)
                     client.Close()
                 End If
             Next
-            names.Sort()
+            names.Sort(StringComparer.Ordinal)
             Return names.ToArray()
         End Function
 
+        ''' <summary>Throws, leaving Active False, when the name is unknown or nothing answers.</summary>
         Public Sub Open()
             If Active Then Exit Sub
             Dim name = DeviceName.Substring(DeviceName.LastIndexOf("\"c) + 1)
             Dim address As String = Nothing
             If Not ConfiguredPorts().TryGetValue(name, address) Then Throw New IO.IOException("No such port: " & name)
-            Dim client = Connect(address)
+            Dim client = Connect(address, OpenTimeout)
             If client Is Nothing Then Throw New IO.IOException("Nothing answers at " & name)
             _Context = SynchronizationContext.Current
             SyncLock _Lock
                 _Input.Clear()
             End SyncLock
             _Client = client
-            Dim reader As New Thread(Sub() ReadLoop(client)) With {.IsBackground = True}
+            Dim reader As New Thread(Sub() ReadLoop(client)) With {.IsBackground = True, .Name = "ComPort " & name}
             reader.Start()
         End Sub
 
@@ -139,24 +180,24 @@ Namespace Global.Winsoft.ComPort
             Catch
             End Try
             ' The meter went away unless this port was closed on purpose.
-            If Object.ReferenceEquals(_Client, client) Then
-                _Client = Nothing
+            If Interlocked.CompareExchange(_Client, Nothing, client) Is client Then
                 client.Close()
                 Raise(Sub() RaiseEvent Closed(Me, EventArgs.Empty))
             End If
         End Sub
 
+        ''' <summary>Raises on the opening thread's SynchronizationContext, when it had one.</summary>
         Private Sub Raise(ByVal action As Action)
-            If _Context IsNot Nothing Then
-                _Context.Post(Sub(state) action(), Nothing)
+            Dim context = _Context
+            If context IsNot Nothing Then
+                context.Post(Sub(state) action(), Nothing)
             Else
                 action()
             End If
         End Sub
 
         Public Sub Close()
-            Dim client = _Client
-            _Client = Nothing
+            Dim client = Interlocked.Exchange(_Client, Nothing)
             If client IsNot Nothing Then client.Close()
         End Sub
 
@@ -179,8 +220,9 @@ Namespace Global.Winsoft.ComPort
         End Function
 
         Public Sub WriteBytes(ByVal bytes As Byte())
-            If Not Active Then Throw New InvalidOperationException("Port closed")
-            _Client.GetStream().Write(bytes, 0, bytes.Length)
+            Dim client = _Client
+            If client Is Nothing Then Throw New InvalidOperationException("Port closed")
+            client.GetStream().Write(bytes, 0, bytes.Length)
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose

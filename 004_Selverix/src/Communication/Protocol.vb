@@ -96,11 +96,11 @@ Public Class Protocol
         End If
     End Sub
     Protected Overridable Sub OnReportNowMeasurement(ByVal response As Responses.Response)
-        If response IsNot Nothing Then RaiseEvent ResponseNowMeasurement(Me, New Responses.ResponseEventArgs(response))
+        If response IsNot Nothing Then RaiseEvent ReportNowMeasurement(Me, New Responses.ResponseEventArgs(response))
     End Sub
 
     Protected Overridable Sub OnReportDisplayData(ByVal response As Responses.Response)
-        If response IsNot Nothing Then RaiseEvent ResponseDisplayData(Me, New Responses.ResponseEventArgs(response))
+        If response IsNot Nothing Then RaiseEvent ReportDisplayData(Me, New Responses.ResponseEventArgs(response))
     End Sub
 
     Protected Overridable Sub OnResponseNowMeasurement(ByVal response As Responses.Response)
