@@ -334,11 +334,12 @@ Public Class StandInMeter : Implements IDisposable
         Dim pressed = status And Not _Keys
         _Keys = status
         Dim names = Enumerable.Range(0, KeyNames.Length).Where(Function(bit) (pressed >> bit And 1) = 1).Select(Function(bit) KeyNames(bit))
+        Dim note = If(names.Any(), ", keys " & String.Join(" ", names), "")
         If (pressed And 1) <> 0 Then
             _PowerOff = Not _PowerOff
             _Hold = False : _MaxMin = 0 : _Rel = Double.NaN
         End If
-        If _PowerOff Then Return ", keys " & String.Join(" ", names) & ", power off"
+        If _PowerOff Then Return note & ", power off"
         If (pressed And 2) <> 0 Then _Held = If(_Hold, Nothing, Shown())
         _Hold = _Held IsNot Nothing
         If (pressed And 4) <> 0 Then
@@ -349,7 +350,7 @@ Public Class StandInMeter : Implements IDisposable
         If (pressed And 16) <> 0 Then _Fahrenheit = Not _Fahrenheit
         If (pressed And 32) <> 0 Then _Rel = If(Double.IsNaN(_Rel), Reading(MainProbe), Double.NaN)
         If (pressed And 64) <> 0 AndAlso Input = DeviceInput.Dual Then _Swapped = Not _Swapped : _MaxMin = 0
-        Return If(names.Any(), ", keys " & String.Join(" ", names), "")
+        Return note
     End Function
 
     Private ReadOnly Property MainProbe As Integer

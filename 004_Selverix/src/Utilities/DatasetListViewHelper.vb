@@ -102,7 +102,9 @@ Namespace Utilities
             ' Removing before adding keeps exactly one subscription across repeated calls. It also
             ' keeps the rebuild below from writing widths back while headers are recreated.
             RemoveHandler Me.ListView.ColumnWidthChanged, AddressOf Me.ListView_ColumnWidthChanged
-            Me.ListView.Clear()
+            ' A virtual list holds no items, so clearing the headers is the whole of Clear; Mono's
+            ' Clear throws on a virtual list.
+            If Me.ListView.VirtualMode Then Me.ListView.Columns.Clear() Else Me.ListView.Clear()
 
             Dim col As ColumnHeader
             Dim index As Integer
