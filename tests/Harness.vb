@@ -4,7 +4,7 @@ Imports MeterStandIn
 ''' <summary>
 ''' The protocol's receiver and request queue use Windows Forms timers, and the ComPort stand-in
 ''' posts its events to the opening thread's context: tests run their exchange on a thread with a
-''' WindowsFormsSynchronizationContext and pump it, every wait bounded.
+''' Windows Forms context (ThreadFormsContext) and pump it, every wait bounded.
 ''' </summary>
 Public Module Harness
     ''' <summary>Runs body on a forms thread; its exception, if any, is thrown here.</summary>
@@ -12,7 +12,7 @@ Public Module Harness
         Dim failure As Exception = Nothing
         Dim worker As New Thread(Sub()
                                      Try
-                                         SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+                                         SynchronizationContext.SetSynchronizationContext(New ThreadFormsContext())
                                          body()
                                      Catch ex As Exception
                                          failure = ex
@@ -43,3 +43,25 @@ Public Module Harness
         Return meter
     End Function
 End Module
+
+''' <summary>
+''' Posts through a control made on the thread that creates this context, as the program's one UI
+''' thread does. Mono's WindowsFormsSynchronizationContext posts every instance's work through one
+''' control, made on the first thread that used the class, so a later forms thread (another test)
+''' would never get its posts.
+''' </summary>
+Public NotInheritable Class ThreadFormsContext : Inherits SynchronizationContext
+    Private ReadOnly Target As New Control()
+    Public Sub New()
+        Dim handle = Target.Handle
+    End Sub
+    Public Overrides Sub Post(ByVal d As SendOrPostCallback, ByVal state As Object)
+        Target.BeginInvoke(d, state)
+    End Sub
+    Public Overrides Sub Send(ByVal d As SendOrPostCallback, ByVal state As Object)
+        Target.Invoke(d, state)
+    End Sub
+    Public Overrides Function CreateCopy() As SynchronizationContext
+        Return Me
+    End Function
+End Class

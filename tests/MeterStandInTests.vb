@@ -43,7 +43,7 @@ Public Class MeterStandInTests
         Dim worker As New Thread(
             Sub()
                 Try
-                    SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+                    SynchronizationContext.SetSynchronizationContext(New ThreadFormsContext())
                     Using protocol As New Protocol()
                         AddHandler protocol.ResponseDeviceInformation, Sub(s, e) information = DirectCast(e.Response, DeviceInformationResponse).DeviceInformation
                         AddHandler protocol.ResponseReadMeasurements, Sub(s, e) read = DirectCast(e.Response, ReadMeasurementsResponse)

@@ -235,7 +235,7 @@ Partial Public Class OptionsForm
     Private ReadOnly Property PcSerialPortChanged As Boolean
         Get
             If (Me.AutoPortCheckBox.Checked = My.Settings.AutoPort) _
-                OrElse (Me.SerialPortComboBox.Text = My.Settings.PortName) Then Return False
+                AndAlso (Me.SerialPortComboBox.Text = My.Settings.PortName) Then Return False
 
             Return True
 
@@ -479,6 +479,14 @@ NextStep:
         If Me.Status = MyStatus.DownloadMeterSetup AndAlso Me.MeterSetupStep = MeterSetup.FirstStep Then
             RemoveHandler Me.Protocol.ResponseGetAlarmSetting, AddressOf Me.Protocol_ResponseGetAlarm
             Me.UIThread(Sub()
+                            ' The boxes get copies, so edits do not write into the baseline.
+                            Me.OldAlarm = DirectCast(e.Response, AlarmSettingsResponse).Alarm
+                            Me.T1HighAlarmNumericUpDown.SetValue(CType(Me.OldAlarm.T1High.Clone(), TemperatureValue))
+                            Me.T1LowAlarmNumericUpDown.SetValue(CType(Me.OldAlarm.T1Low.Clone(), TemperatureValue))
+                            Me.T2HighAlarmNumericUpDown.SetValue(CType(Me.OldAlarm.T2High.Clone(), TemperatureValue))
+                            Me.T2LowAlarmNumericUpDown.SetValue(CType(Me.OldAlarm.T2Low.Clone(), TemperatureValue))
+
+                            Me.DownloadMeterNext()
                         End Sub)
 
         End If
@@ -518,8 +526,11 @@ NextStep:
         If Me.Status = MyStatus.DownloadMeterSetup AndAlso Me.MeterSetupStep = MeterSetup.Offset Then
             RemoveHandler Me.Protocol.ResponseGetOffsetSettings, AddressOf Me.Protocol_ResponseGetOffset
             Me.UIThread(Sub()
-                            Me.OldOffset.T1 = CType(Me.T1OffsetNumericUpDown.GetValue().Clone(), TemperatureValue)
-                            Me.OldOffset.T2 = CType(Me.T2OffsetNumericUpDown.GetValue().Clone(), TemperatureValue)
+                            Me.OldOffset = DirectCast(e.Response, OffsetSettingsResponse).Offset
+                            Me.T1OffsetNumericUpDown.SetValue(CType(Me.OldOffset.T1.Clone(), TemperatureValue))
+                            Me.T2OffsetNumericUpDown.SetValue(CType(Me.OldOffset.T2.Clone(), TemperatureValue))
+
+                            Me.DownloadMeterNext()
                         End Sub)
         End If
     End Sub
@@ -982,11 +993,11 @@ NextStep:
         End Using
     End Sub
     Private Sub OptionsTreeView_AfterSelect(ByVal sender As Object, ByVal e As TreeViewEventArgs) Handles OptionsTreeView.AfterSelect
-        ' Nodes are found by the keys GeneralNode and MeterNode. Both panels fill OptionsPanel,
-        ' and BringToFront shows the selected one.
-        If e.Node Is Me.OptionsTreeView.Nodes("GeneralNode") Then
+        ' Nodes are told apart by their Tags GeneralNode and MeterNode (Mono loses their Name). Both
+        ' panels fill OptionsPanel, and BringToFront shows the selected one.
+        If CStr(e.Node.Tag) = "GeneralNode" Then
             Me.PcPanel.BringToFront()
-        ElseIf e.Node Is Me.OptionsTreeView.Nodes("MeterNode") Then
+        ElseIf CStr(e.Node.Tag) = "MeterNode" Then
             Me.MeterPanel.BringToFront()
         End If
     End Sub
