@@ -53,6 +53,8 @@ End Module
 Public NotInheritable Class ThreadFormsContext : Inherits SynchronizationContext
     Private ReadOnly Target As New Control()
     Public Sub New()
+        ' Mono would otherwise put a WindowsFormsSynchronizationContext back on every new control.
+        WindowsFormsSynchronizationContext.AutoInstall = False
         Dim handle = Target.Handle
     End Sub
     Public Overrides Sub Post(ByVal d As SendOrPostCallback, ByVal state As Object)

@@ -3,6 +3,7 @@ Imports Selverix.Devices.Communication
 Imports Selverix.Devices.Communication.Requests
 Imports Selverix.Devices.Communication.Responses
 Imports Selverix.Devices.Measurements
+Imports AutoRecord = Selverix.Devices.AutoRecord
 Imports Xunit
 
 ''' <summary>
