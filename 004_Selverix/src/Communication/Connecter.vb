@@ -33,7 +33,6 @@ Namespace Communication
 
         Public Sub Connect(ByVal priorPort As String)
             Disconnect()
-            Protocol.SetCommunicationStatus(CommunicationStatus.Offline)
             Ports.Clear()
             Dim candidates = If(CheckedPorts IsNot Nothing AndAlso CheckedPorts.Length > 0, CheckedPorts, System.IO.Ports.SerialPort.GetPortNames())
             If Not String.IsNullOrEmpty(priorPort) Then Ports.Enqueue(priorPort)
@@ -62,10 +61,10 @@ Namespace Communication
 
         Private Sub TryNextPort()
             ResponseTimer.Stop()
+            ' Offline clears what the previous port left in the queue.
+            Protocol.SetCommunicationStatus(CommunicationStatus.Offline)
             Do While Ports.Count > 0
                 Dim port = Ports.Dequeue()
-                ' Offline again clears what the previous port left in the queue.
-                Protocol.SetCommunicationStatus(CommunicationStatus.Offline)
                 If Protocol.OpenPort(port) Then
                     Protocol.SendRequest(Request)
                     ResponseTimer.Interval = Math.Max(1, Request.ResponseTimeOut)
