@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Threading
 Imports Selverix.Devices
 Imports Selverix.Devices.Communication
 Imports Selverix.Devices.Communication.Requests
@@ -27,23 +26,18 @@ Public Class MeterStandInTests
         End Using
 
         Dim lines As New List(Of String)
-        Dim meter As New StandInMeter(StandInMeter.LoadLog(csv))
+        Dim comName As String = Nothing
+        Dim meter = StartMeter(StandInMeter.LoadLog(csv), comName)
         meter.Output = Sub(line)
                            SyncLock lines
                                lines.Add(line)
                            End SyncLock
                        End Sub
-        Dim comName = "COM" & meter.Start(0)
-        Environment.SetEnvironmentVariable(comName, meter.Address)
 
         Dim opened As Boolean, information As IDeviceInformation = Nothing, read As ReadMeasurementsResponse = Nothing
-        Dim failure As Exception = Nothing
-        ' The Protocol's receiver and queue use Windows Forms timers, and the ComPort posts its
-        ' events to the opening thread's context: run on a thread that has one and pump it.
-        Dim worker As New Thread(
-            Sub()
-                Try
-                    SynchronizationContext.SetSynchronizationContext(New ThreadFormsContext())
+        Try
+            OnFormsThread(
+                Sub()
                     Using protocol As New Protocol()
                         AddHandler protocol.ResponseDeviceInformation, Sub(s, e) information = DirectCast(e.Response, DeviceInformationResponse).DeviceInformation
                         AddHandler protocol.ResponseReadMeasurements, Sub(s, e) read = DirectCast(e.Response, ReadMeasurementsResponse)
@@ -51,29 +45,16 @@ Public Class MeterStandInTests
                         If Not opened Then Return
                         protocol.SendRequest(New Request(RequestCommand.RetrieveDeviceInformation))
                         protocol.SendRequest(New ReadMeasurementsRequest(0, records.Length))
-                        Dim clock = Stopwatch.StartNew()
-                        Do While (information Is Nothing OrElse read Is Nothing) AndAlso clock.ElapsedMilliseconds < 10000
-                            Application.DoEvents()
-                            Thread.Sleep(5)
-                        Loop
+                        PumpUntil(Function() information IsNot Nothing AndAlso read IsNot Nothing)
                         protocol.ClosePort()
                     End Using
-                Catch ex As Exception
-                    failure = ex
-                End Try
-            End Sub)
-        Try
-            worker.SetApartmentState(ApartmentState.STA)
-            worker.IsBackground = True
-            worker.Start()
-            Assert.True(worker.Join(30000), "the exchange did not end in time")
+                End Sub)
         Finally
             meter.Dispose()
             Environment.SetEnvironmentVariable(comName, Nothing)
             File.Delete(csv)
         End Try
 
-        Assert.Null(failure)
         Assert.True(opened, "Protocol.OpenPort failed")
         Dim log = String.Join(Environment.NewLine, lines)
         Assert.True(information IsNot Nothing, "no device information; stand-in said:" & Environment.NewLine & log)
