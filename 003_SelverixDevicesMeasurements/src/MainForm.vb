@@ -652,7 +652,7 @@ Partial Public Class MainForm
     ''' If an options window is already visible, it is brought forward instead of opening a second
     ''' one.
     ''' </summary>
-    Private Sub ShowOptions(ByVal owner As Form)
+    Friend Sub ShowOptions(ByVal owner As Form)
         If OptionsForm IsNot Nothing AndAlso (Not OptionsForm.IsDisposed) AndAlso OptionsForm.Visible Then
             OptionsForm.Activate()
             Exit Sub

@@ -375,4 +375,8 @@ Partial Public Class MeasurementsGraphForm
     End Function
 
 #End Region
+
+    Private Sub OptionsToolStripButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles OptionsToolStripButton.Click
+        My.Forms.MainForm.ShowOptions(Me)
+    End Sub
 End Class
