@@ -4,7 +4,7 @@
 Public Class Range(Of T As IComparable(Of T))
     Implements IRange(Of T)
 
-    Public Sub New(ByVal minimum As T, ByVal maximum As T)
+    Public Sub New(minimum As T, maximum As T)
         Me.Minimum = minimum
         Me.Maximum = maximum
     End Sub
@@ -24,7 +24,7 @@ Public Class Range(Of T As IComparable(Of T))
         End Get
     End Property
 
-    Public Function Contains(ByVal valueToFind As T) As Boolean Implements IRange(Of T).Contains
+    Public Function Contains(valueToFind As T) As Boolean Implements IRange(Of T).Contains
         Return valueToFind.CompareTo(Minimum) >= 0 AndAlso valueToFind.CompareTo(Maximum) <= 0
     End Function
 End Class

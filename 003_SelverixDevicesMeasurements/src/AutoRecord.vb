@@ -9,6 +9,7 @@ Public Class AutoRecord
     Inherits Selverix.Errors.ErrorEvents
     Implements IDisposable
 
+#Region "Fields"
     Public Shared ReadOnly Max As Integer = 65535
 
     Private ReadOnly Protocol As Selverix.Devices.Communication.Protocol
@@ -16,13 +17,22 @@ Public Class AutoRecord
     Private Writer As System.IO.StreamWriter
     Private Latest As MeasuredDataset
     Private WithEvents IntervalTimer As New System.Windows.Forms.Timer
+#End Region
 
+#Region "Constructor and Destructor"
     Public Sub New(ByVal protocol As Selverix.Devices.Communication.Protocol, ByVal fileName As String, ByVal intervalSeconds As Integer)
         Me.Protocol = protocol
         Me.FileName = fileName
         Interval = intervalSeconds
     End Sub
 
+    Public Sub Dispose() Implements IDisposable.Dispose
+        [Stop]()
+        IntervalTimer.Dispose()
+    End Sub
+#End Region
+
+#Region "Properties"
     Private _Index As Integer
     ''' <summary>
     ''' The number of lines written.
@@ -41,7 +51,7 @@ Public Class AutoRecord
             Return IntervalTimer.Interval \ 1000
         End Get
         Set(ByVal value As Integer)
-            IntervalTimer.Interval = Math.Max(1, value) * 1000
+            IntervalTimer.Interval = value * 1000
         End Set
     End Property
 
@@ -50,7 +60,9 @@ Public Class AutoRecord
             Return IntervalTimer.Enabled
         End Get
     End Property
+#End Region
 
+#Region "Recording"
     Public Sub Start()
         Try
             Writer = New System.IO.StreamWriter(FileName, False, System.Text.Encoding.Default)
@@ -60,20 +72,15 @@ Public Class AutoRecord
         End Try
         _Index = 0
         Latest = Nothing
-        AddHandler Protocol.ResponseNowMeasurement, AddressOf Protocol_ResponseNowMeasurement
+        AddHandlerToProtocol()
         IntervalTimer.Start()
     End Sub
 
     Public Sub [Stop]()
         IntervalTimer.Stop()
-        If Protocol IsNot Nothing Then RemoveHandler Protocol.ResponseNowMeasurement, AddressOf Protocol_ResponseNowMeasurement
+        RemoveHandlerFromProtocol()
         If Writer IsNot Nothing Then Writer.Close()
         Writer = Nothing
-    End Sub
-
-    Private Sub Protocol_ResponseNowMeasurement(ByVal sender As Object, ByVal e As ResponseEventArgs)
-        Dim dataset = TryCast(TryCast(e.Response, INowDatasetResponse)?.NowDataset, MeasuredDataset)
-        If dataset IsNot Nothing AndAlso dataset.Useful Then Latest = DirectCast(dataset.Clone(), MeasuredDataset)
     End Sub
 
     Private Sub IntervalTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles IntervalTimer.Tick
@@ -90,13 +97,27 @@ Public Class AutoRecord
         _Index += 1
         RaiseEvent Recording(Me, New RecordEventArgs(dataset))
     End Sub
+#End Region
 
-    Public Event Recording As EventHandler(Of RecordEventArgs)
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        [Stop]()
-        IntervalTimer.Dispose()
+#Region "Handles Protocol"
+    Private Sub AddHandlerToProtocol()
+        RemoveHandlerFromProtocol()
+        AddHandler Protocol.ResponseNowMeasurement, AddressOf Protocol_ResponseNowMeasurement
     End Sub
+
+    Private Sub RemoveHandlerFromProtocol()
+        RemoveHandler Protocol.ResponseNowMeasurement, AddressOf Protocol_ResponseNowMeasurement
+    End Sub
+
+    Private Sub Protocol_ResponseNowMeasurement(ByVal sender As Object, ByVal e As ResponseEventArgs)
+        Dim dataset = TryCast(TryCast(e.Response, INowDatasetResponse)?.NowDataset, MeasuredDataset)
+        If dataset IsNot Nothing AndAlso dataset.Useful Then Latest = DirectCast(dataset.Clone(), MeasuredDataset)
+    End Sub
+#End Region
+
+#Region "Events"
+    Public Event Recording As EventHandler(Of RecordEventArgs)
+#End Region
 End Class
 
 Public Class RecordEventArgs

@@ -256,16 +256,6 @@ Public Class StandInMeter : Implements IDisposable
                 Next
                 note = String.Format(", records {0} to {1}", index, index + count - 1)
                 Return reply.ToArray()
-            Case RequestCommand.SaveMeasurements
-                Need(message, 3 + 9 * message(2))
-                Dim index = BitConverter.ToUInt16(message, 0) - 1
-                If index < 0 OrElse index > _Records.Count OrElse index + message(2) > MemoryCapacity Then Throw New ArgumentException("cannot save at index " & index)
-                For i = 0 To message(2) - 1
-                    Dim dataset = MeasuredDataset.FromProtocol(message, 3 + 9 * i)
-                    If index + i < _Records.Count Then _Records(index + i) = dataset Else _Records.Add(dataset)
-                Next
-                note = String.Format(", {0} records saved at {1}", message(2), index)
-                Return {}
             Case RequestCommand.GetAlarmSettings
                 Return _Alarm.ToProtocol()
             Case RequestCommand.SetAlarmSettings

@@ -114,8 +114,6 @@ Namespace Global.NPlot
     ''' <summary>The plot surface: the lines, their axes and legend, and the settings for drawing and zooming.</summary>
     Public Class PlotSurface2D
         Private ReadOnly plots As New List(Of (Plot As Plots.LinePlot, X As Axis, Y As Axis))
-        Private ReadOnly xTop As New Axis(True)
-        Private ReadOnly yRight As New List(Of Axis)
         Private ReadOnly font As New Font(FontFamily.GenericSansSerif, 8.25F)
 
         ''' <summary>Raised by Refresh, so that the control showing the surface draws it again.</summary>
@@ -149,23 +147,20 @@ Namespace Global.NPlot
             plots.Clear()
             Legend = Nothing
             XAxis1.HasRange = False : XAxis1.Label = ""
-            xTop.HasRange = False
             YAxis1.Clear()
-            yRight.Clear()
         End Sub
 
         ''' <summary>
-        ''' Adds a line against the X axis at xPosition and the Y axis number yAxisIndex at
-        ''' yPosition. With updateXAxis/updateYAxis the axis world is widened to take in the
+        ''' Adds a line against the bottom X axis and the left Y axis number yAxisIndex (the
+        ''' program uses no other positions). With updateXAxis/updateYAxis the axis world is widened to take in the
         ''' limits, where a limit that is Nothing means the data's own end (widened by 5% on Y).
         ''' </summary>
         Public Sub Add(ByVal plot As Plots.LinePlot, ByVal xPosition As XAxisPosition, ByVal yPosition As YAxisPosition, ByVal updateXAxis As Boolean, ByVal updateYAxis As Boolean, ByVal minX As Object, ByVal maxX As Object, ByVal minY As Object, ByVal maxY As Object, ByVal yAxisIndex As Integer)
-            Dim xa = If(xPosition = XAxisPosition.Bottom, XAxis1, xTop)
-            Dim ys = If(yPosition = YAxisPosition.Left, YAxis1, yRight)
-            Do While ys.Count <= yAxisIndex
-                ys.Add(New Axis(False))
+            Dim xa = XAxis1
+            Do While YAxis1.Count <= yAxisIndex
+                YAxis1.Add(New Axis(False))
             Loop
-            Dim ya = ys(yAxisIndex)
+            Dim ya = YAxis1(yAxisIndex)
             If updateXAxis Then Fit(xa, plot.Xs, minX, maxX, 0)
             If updateYAxis Then Fit(ya, plot.Ys, minY, maxY, 0.05)
             If Not xa.HasRange Then xa.Include(Today.ToOADate, Today.AddDays(1).ToOADate)
@@ -196,17 +191,15 @@ Namespace Global.NPlot
         ''' view: 0..1 keeps it, 0.1..1.1 moves it by a tenth, 0.25..0.75 zooms in on the middle.
         ''' </summary>
         Public Sub ZoomView(ByVal fx0 As Double, ByVal fx1 As Double, ByVal fy0 As Double, ByVal fy1 As Double)
-            For Each a In {XAxis1, xTop}
-                a.Zoom(fx0, fx1, LargestAllowedZoomInRatio, SmallestAllowedZoomOutRatio)
-            Next
-            For Each a In YAxis1.Concat(yRight)
+            XAxis1.Zoom(fx0, fx1, LargestAllowedZoomInRatio, SmallestAllowedZoomOutRatio)
+            For Each a In YAxis1
                 a.Zoom(fy0, fy1, LargestAllowedZoomInRatio, SmallestAllowedZoomOutRatio)
             Next
         End Sub
 
         ''' <summary>Shows every axis's whole original world again.</summary>
         Public Sub ResetView()
-            For Each a In YAxis1.Concat(yRight).Concat({XAxis1, xTop})
+            For Each a In YAxis1.Concat({XAxis1})
                 a.ResetView()
             Next
         End Sub
@@ -245,12 +238,10 @@ Namespace Global.NPlot
             g.Restore(outer)
         End Sub
 
-        ' Sides are numbered 0 bottom, 1 top, 2 left, 3 right.
+        ' Sides are numbered 0 bottom, 1 top, 2 left, 3 right; axes stand on the bottom and left.
         Private Iterator Function Sides() As IEnumerable(Of (Side As Integer, Axes As List(Of Axis)))
             Yield (0, If(XAxis1.HasRange, New List(Of Axis) From {XAxis1}, New List(Of Axis)))
-            Yield (1, If(xTop.HasRange, New List(Of Axis) From {xTop}, New List(Of Axis)))
             Yield (2, YAxis1)
-            Yield (3, yRight)
         End Function
 
         Private Function Layout(ByVal g As Graphics, ByVal bounds As Rectangle) As Rectangle
@@ -288,9 +279,9 @@ Namespace Global.NPlot
         End Function
 
         Private Sub DrawAxis(ByVal g As Graphics, ByVal a As Axis, ByVal area As Rectangle, ByVal side As Integer, ByVal offset As Single)
-            Dim horizontal = side < 2
-            Dim dir = If(side = 0 OrElse side = 3, 1, -1)
-            Dim base = If(side = 0, area.Bottom, If(side = 1, area.Top, If(side = 2, area.Left, area.Right))) + dir * offset
+            Dim horizontal = side = 0
+            Dim dir = If(horizontal, 1, -1)
+            Dim base = If(horizontal, area.Bottom, area.Left) + dir * offset
             Dim length = If(horizontal, area.Width, area.Height)
             Dim [step] As Double
             Dim near = If(dir > 0, StringAlignment.Near, StringAlignment.Far)
@@ -323,7 +314,7 @@ Namespace Global.NPlot
                     Dim state = g.Save()
                     g.TranslateTransform(at, (area.Top + area.Bottom) / 2.0F)
                     g.RotateTransform(-90)
-                    sf.LineAlignment = If(dir > 0, StringAlignment.Near, StringAlignment.Far)
+                    sf.LineAlignment = StringAlignment.Far
                     g.DrawString(a.Label, font, Brushes.Black, 0, 0, sf)
                     g.Restore(state)
                 End If

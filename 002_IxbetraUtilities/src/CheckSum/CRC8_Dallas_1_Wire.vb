@@ -8,7 +8,7 @@ Namespace Global.Ixbetra.CheckSum
         End Sub
 
         ''' <summary>One step: the running crc after value.</summary>
-        Public Shared Function CalculateCRC(ByVal crc As Byte, ByVal value As Byte) As Byte
+        Public Shared Function CalculateCRC(crc As Byte, value As Byte) As Byte
             Dim c As Integer = crc Xor value
             For bit As Integer = 0 To 7
                 If (c And 1) <> 0 Then c = (c >> 1) Xor &H8C Else c >>= 1
@@ -17,7 +17,7 @@ Namespace Global.Ixbetra.CheckSum
         End Function
 
         ''' <summary>The CRC of the first count bytes of packet.</summary>
-        Public Shared Function PacketCRC(ByVal packet As Byte(), ByVal count As Integer) As Byte
+        Public Shared Function PacketCRC(packet As Byte(), count As Integer) As Byte
             Dim crc As Byte = 0
             For i As Integer = 0 To count - 1
                 crc = CalculateCRC(crc, packet(i))

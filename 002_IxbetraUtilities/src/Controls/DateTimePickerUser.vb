@@ -17,7 +17,7 @@ Namespace Global.Ixbetra.Controls
             Get
                 Return MyBase.Value
             End Get
-            Set(ByVal value As DateTime)
+            Set(value As DateTime)
                 _SettingByCode = True
                 Try
                     MyBase.Value = value

@@ -19,10 +19,10 @@ Namespace Global.Ixbetra.Plots
             Zooming
         End Enum
 
-        Private area As Rectangle
-        Private gestureNow As Gesture
-        Private start As Point
-        Private last As Point
+        Private _Area As Rectangle
+        Private _GestureNow As Gesture
+        Private _Start As Point
+        Private _Last As Point
 
         Public ReadOnly Property PlotSurface As New PlotSurface2D
         Public Property ZoomBySelection As Boolean
@@ -36,75 +36,70 @@ Namespace Global.Ixbetra.Plots
             AddHandler PlotSurface.RefreshRequested, Sub() Refresh()
         End Sub
 
-        Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
+        Protected Overrides Sub OnPaint(e As PaintEventArgs)
             MyBase.OnPaint(e)
             PlotSurface.Draw(e.Graphics, ClientRectangle)
-            area = PlotSurface.PlotArea(e.Graphics, ClientRectangle)
-            If gestureNow = Gesture.Selecting Then
+            _Area = PlotSurface.PlotArea(e.Graphics, ClientRectangle)
+            If _GestureNow = Gesture.Selecting Then
                 Using pen As New Pen(Color.Black) With {.DashStyle = Drawing2D.DashStyle.Dash}
-                    e.Graphics.DrawRectangle(pen, Selection(last))
+                    e.Graphics.DrawRectangle(pen, Selection(_Last))
                 End Using
-            End If
-            If PlotSurface.ShowCoordinates AndAlso area.Contains(last) AndAlso PlotSurface.YAxis1.Count > 0 Then
-                Dim x = PlotSurface.XAxis1, y = PlotSurface.YAxis1(0)
-                Dim text = String.Format("{0}  {1:0.###}", Date.FromOADate(x.Min + FX(last.X) * (x.Max - x.Min)), y.Min + FY(last.Y) * (y.Max - y.Min))
-                e.Graphics.DrawString(text, Font, Brushes.Black, area.Right - e.Graphics.MeasureString(text, Font).Width - 2, area.Top + 2)
             End If
         End Sub
 
         ' Fractions of the plot area: FX from the left, FY from the bottom.
-        Private Function FX(ByVal x As Integer) As Double
-            Return (x - area.Left) / CDbl(area.Width)
+        Private Function FX(x As Integer) As Double
+            Return (x - _Area.Left) / CDbl(_Area.Width)
         End Function
 
-        Private Function FY(ByVal y As Integer) As Double
-            Return (area.Bottom - y) / CDbl(area.Height)
+        Private Function FY(y As Integer) As Double
+            Return (_Area.Bottom - y) / CDbl(_Area.Height)
         End Function
 
-        Private Function Selection(ByVal p As Point) As Rectangle
-            Return Rectangle.Intersect(area, Rectangle.FromLTRB(Math.Min(start.X, p.X), Math.Min(start.Y, p.Y), Math.Max(start.X, p.X), Math.Max(start.Y, p.Y)))
+        Private Function Selection(p As Point) As Rectangle
+            Return Rectangle.Intersect(_Area, Rectangle.FromLTRB(Math.Min(_Start.X, p.X), Math.Min(_Start.Y, p.Y), Math.Max(_Start.X, p.X), Math.Max(_Start.Y, p.Y)))
         End Function
 
         ''' <summary>Zooms by kx and ky (below 1: in) keeping the point at fractions fx, fy in place.</summary>
-        Private Sub ZoomAt(ByVal fx As Double, ByVal fy As Double, ByVal kx As Double, ByVal ky As Double)
+        Private Sub ZoomAt(fx As Double, fy As Double, kx As Double, ky As Double)
             PlotSurface.ZoomView(fx * (1 - kx), fx + (1 - fx) * kx, fy * (1 - ky), fy + (1 - fy) * ky)
             Invalidate()
         End Sub
 
-        Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
+        Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
             MyBase.OnMouseDown(e)
             Focus()
-            start = e.Location
-            last = e.Location
-            If Not area.Contains(e.Location) Then Return
+            _Start = e.Location
+            _Last = e.Location
+            If Not _Area.Contains(e.Location) Then Return
             If e.Button = MouseButtons.Left AndAlso ZoomBySelection Then
-                gestureNow = Gesture.Selecting
+                _GestureNow = Gesture.Selecting
             ElseIf e.Button = MouseButtons.Left AndAlso Dragable Then
-                gestureNow = Gesture.Moving
+                _GestureNow = Gesture.Moving
             ElseIf e.Button = MouseButtons.Right AndAlso ZoomByDrag Then
-                gestureNow = Gesture.Zooming
+                _GestureNow = Gesture.Zooming
             End If
         End Sub
 
-        Protected Overrides Sub OnMouseMove(ByVal e As MouseEventArgs)
+        Protected Overrides Sub OnMouseMove(e As MouseEventArgs)
             MyBase.OnMouseMove(e)
             Select Case PlotSurface.plotCursor
-                Case CursorType.Hand : Cursor = If(area.Contains(e.Location), Cursors.Hand, Cursors.Default)
-                Case CursorType.ZoomCross : Cursor = If(area.Contains(e.Location), Cursors.Cross, Cursors.Default)
+                Case CursorType.Hand : Cursor = If(_Area.Contains(e.Location), Cursors.Hand, Cursors.Default)
+                Case CursorType.ZoomCross : Cursor = If(_Area.Contains(e.Location), Cursors.Cross, Cursors.Default)
                 Case Else : Cursor = Cursors.Default
             End Select
-            Dim dx = (e.X - last.X) / CDbl(area.Width), dy = (e.Y - last.Y) / CDbl(area.Height)
-            Select Case gestureNow
+            Dim dx = (e.X - _Last.X) / CDbl(_Area.Width), dy = (e.Y - _Last.Y) / CDbl(_Area.Height)
+            Select Case _GestureNow
                 Case Gesture.Moving : PlotSurface.ZoomView(-dx, 1 - dx, dy, 1 + dy)
-                Case Gesture.Zooming : ZoomAt(FX(start.X), FY(start.Y), Math.Exp(-dx * 2), Math.Exp(dy * 2))
+                Case Gesture.Zooming : ZoomAt(FX(_Start.X), FY(_Start.Y), Math.Exp(-dx * 2), Math.Exp(dy * 2))
             End Select
-            last = e.Location
-            If gestureNow <> Gesture.None OrElse PlotSurface.ShowCoordinates Then Invalidate()
+            _Last = e.Location
+            If _GestureNow <> Gesture.None Then Invalidate()
         End Sub
 
-        Protected Overrides Sub OnMouseUp(ByVal e As MouseEventArgs)
+        Protected Overrides Sub OnMouseUp(e As MouseEventArgs)
             MyBase.OnMouseUp(e)
-            If gestureNow = Gesture.Selecting Then
+            If _GestureNow = Gesture.Selecting Then
                 Dim r = Selection(e.Location)
                 Dim zx = r.Width >= PlotSurface.xAxisMinimumPixelDistanceForSelect
                 Dim zy = r.Height >= PlotSurface.yAxisMinimumPixelDistanceForSelect
@@ -112,26 +107,26 @@ Namespace Global.Ixbetra.Plots
                     PlotSurface.ZoomView(If(zx, FX(r.Left), 0), If(zx, FX(r.Right), 1), If(zy, FY(r.Bottom), 0), If(zy, FY(r.Top), 1))
                 End If
             End If
-            gestureNow = Gesture.None
+            _GestureNow = Gesture.None
             Invalidate()
         End Sub
 
-        Protected Overrides Sub OnMouseWheel(ByVal e As MouseEventArgs)
+        Protected Overrides Sub OnMouseWheel(e As MouseEventArgs)
             MyBase.OnMouseWheel(e)
-            If ZoomByMouseWheel AndAlso area.Contains(e.Location) Then
+            If ZoomByMouseWheel AndAlso _Area.Contains(e.Location) Then
                 Dim k = Math.Pow(0.8, e.Delta / 120.0)
                 ZoomAt(FX(e.X), FY(e.Y), k, k)
             End If
         End Sub
 
-        Protected Overrides Function IsInputKey(ByVal keyData As Keys) As Boolean
+        Protected Overrides Function IsInputKey(keyData As Keys) As Boolean
             Select Case keyData
                 Case Keys.Left, Keys.Right, Keys.Up, Keys.Down : Return KeyWorkable
             End Select
             Return MyBase.IsInputKey(keyData)
         End Function
 
-        Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)
+        Protected Overrides Sub OnKeyDown(e As KeyEventArgs)
             MyBase.OnKeyDown(e)
             If Not KeyWorkable Then Return
             Select Case e.KeyCode

@@ -7,7 +7,7 @@ Namespace Global.Ixbetra.UIThreadHelper
         ''' thread, else directly.
         ''' </summary>
         <Extension()>
-        Public Sub UIThread(ByVal control As Control, ByVal action As Action)
+        Public Sub UIThread(control As Control, action As Action)
             If control.InvokeRequired Then
                 control.Invoke(action)
             Else

@@ -9,18 +9,24 @@ Namespace Communication
     ''' is not blocked.
     ''' </summary>
     Public Class Connecter
+
+#Region "Private Fields"
         Private ReadOnly Protocol As Protocol
         Private ReadOnly CheckedPorts() As String
         Private ReadOnly Request As Requests.Request
         Private ReadOnly Ports As New Queue(Of String)
         Private WithEvents ResponseTimer As New System.Windows.Forms.Timer
+#End Region
 
+#Region "Constructor"
         Public Sub New(ByVal protocol As Protocol, ByVal checkedPorts() As String, ByVal request As Requests.Request)
             Me.Protocol = protocol
             Me.CheckedPorts = checkedPorts
             Me.Request = request
         End Sub
+#End Region
 
+#Region "Properties"
         Private _Enabled As Boolean
         ''' <summary>
         ''' True while a search is running.
@@ -30,7 +36,9 @@ Namespace Communication
                 Return _Enabled
             End Get
         End Property
+#End Region
 
+#Region "Search"
         Public Sub Connect(ByVal priorPort As String)
             Disconnect()
             Ports.Clear()
@@ -40,7 +48,7 @@ Namespace Communication
                 If Not Ports.Contains(port) Then Ports.Enqueue(port)
             Next
             _Enabled = True
-            AddHandler Protocol.ResponseDeviceInformation, AddressOf Protocol_ResponseDeviceInformation
+            AddHandlerToProtocol()
             TryNextPort()
         End Sub
 
@@ -56,7 +64,7 @@ Namespace Communication
         Private Sub StopSearch()
             _Enabled = False
             ResponseTimer.Stop()
-            RemoveHandler Protocol.ResponseDeviceInformation, AddressOf Protocol_ResponseDeviceInformation
+            RemoveHandlerFromProtocol()
         End Sub
 
         Private Sub TryNextPort()
@@ -67,7 +75,7 @@ Namespace Communication
                 Dim port = Ports.Dequeue()
                 If Protocol.OpenPort(port) Then
                     Protocol.SendRequest(Request)
-                    ResponseTimer.Interval = Math.Max(1, Request.ResponseTimeOut)
+                    ResponseTimer.Interval = Request.ResponseTimeOut
                     ResponseTimer.Start()
                     Exit Sub
                 End If
@@ -80,6 +88,17 @@ Namespace Communication
         Private Sub ResponseTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles ResponseTimer.Tick
             If _Enabled Then TryNextPort()
         End Sub
+#End Region
+
+#Region "Handles Protocol"
+        Private Sub AddHandlerToProtocol()
+            RemoveHandlerFromProtocol()
+            AddHandler Protocol.ResponseDeviceInformation, AddressOf Protocol_ResponseDeviceInformation
+        End Sub
+
+        Private Sub RemoveHandlerFromProtocol()
+            RemoveHandler Protocol.ResponseDeviceInformation, AddressOf Protocol_ResponseDeviceInformation
+        End Sub
 
         Private Sub Protocol_ResponseDeviceInformation(ByVal sender As Object, ByVal e As ResponseEventArgs)
             Dim response = TryCast(e.Response, IDeviceInformationResponse)
@@ -88,9 +107,12 @@ Namespace Communication
             Protocol.SetCommunicationStatus(CommunicationStatus.Online)
             RaiseEvent DeviceConnected(Me, New ConnecterEventArgs(Protocol.PortName, response.DeviceInformation))
         End Sub
+#End Region
 
+#Region "Events"
         Public Event DeviceConnected As EventHandler(Of ConnecterEventArgs)
         Public Event DeviceNotFound As EventHandler
+#End Region
     End Class
 
     Public Class ConnecterEventArgs

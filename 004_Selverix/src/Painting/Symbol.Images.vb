@@ -9,7 +9,7 @@ Partial Public Class Symbol
     ''' </summary>
     Public Sub New(ByVal images As Bitmap(), ByVal location As Point)
         _Image = images
-        _Rectangle = New Rectangle(location, If(images(0) Is Nothing, Size.Empty, images(0).Size))
+        _Rectangle = New Rectangle(location, images(0).Size)
         _Visible = True
     End Sub
 End Class
