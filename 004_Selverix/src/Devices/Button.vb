@@ -10,12 +10,17 @@ Namespace Devices
     Public Class Button
         Inherits Painting.Image
 
+#Region "Private Fields"
         Private _Pressed As Integer = -1
+#End Region
 
+#Region "Constructor"
         Public Sub New(ByVal owner As Control, ByVal symbol() As Symbol)
             MyBase.New(owner, symbol)
         End Sub
+#End Region
 
+#Region "Handlers"
         Protected Overrides Sub AddHandlerAll()
             MyBase.AddHandlerAll()
             RemoveHandlerFromOwner()
@@ -36,7 +41,9 @@ Namespace Devices
                 RemoveHandler Owner.MouseUp, AddressOf Owner_MouseUp
             End If
         End Sub
+#End Region
 
+#Region "Key Images"
         ''' <summary>
         ''' A two-state key of the given size at (x, y) with text centred on it.
         ''' </summary>
@@ -54,6 +61,9 @@ Namespace Devices
             Next
             Return New Symbol(images, New Point(x, y))
         End Function
+#End Region
+
+#Region "Keys"
 
         ''' <summary>
         ''' Releases the key held down, if any.
@@ -81,7 +91,9 @@ Namespace Devices
         Private Sub Owner_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs)
             ComplexButtonUp()
         End Sub
+#End Region
 
+#Region "Events"
         Private Sub OnKeyChanged()
             Dim status(0) As Byte
             If _Pressed >= 0 Then status(0) = CByte(1 << _Pressed)
@@ -89,6 +101,7 @@ Namespace Devices
         End Sub
 
         Public Event KeyChanged As EventHandler(Of ButtonEventArgs)
+#End Region
     End Class
 
     ''' <summary>
