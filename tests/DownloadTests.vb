@@ -4,37 +4,6 @@ Imports Selverix.Devices.Measurements.Temperature
 Imports Xunit
 
 ''' <summary>
-''' Watches the modal windows of the forms thread it is made on: every 100 ms it closes those that
-''' pick chooses (a message box, say), and once the deadline passes every modal one, marking
-''' Expired, so a dialog that never ends fails its test instead of hanging the run.
-''' </summary>
-Friend Class ModalWatch : Implements IDisposable
-    Private WithEvents Timer As New Windows.Forms.Timer With {.Interval = 100}
-    Private ReadOnly Deadline As Date, Pick As Func(Of Form, Boolean)
-    Public Expired As Boolean
-    ''' <summary>The picked forms closed before the deadline.</summary>
-    Public ReadOnly Picked As New List(Of Form)
-
-    Public Sub New(ByVal timeoutMs As Integer, Optional ByVal pick As Func(Of Form, Boolean) = Nothing)
-        Deadline = Date.Now.AddMilliseconds(timeoutMs)
-        Me.Pick = If(pick, Function(f) False)
-        Timer.Start()
-    End Sub
-
-    Private Sub Timer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Timer.Tick
-        Expired = Expired OrElse Date.Now > Deadline
-        For Each form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal AndAlso (Expired OrElse Pick(f))).ToList()
-            If Not Expired Then Picked.Add(form)
-            form.Close()
-        Next
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Timer.Dispose()
-    End Sub
-End Class
-
-''' <summary>
 ''' The program's MeasurementsDownloader (003) reads the meter stand-in's log through the
 ''' project's Downloader: device information, then ReadMeasurements requests of at most
 ''' MeasuredDataset.ProtocolIndexRange.Maximum records each, behind its modal progress form.

@@ -5,8 +5,9 @@ Imports Selverix.Devices.Measurements.Temperature
 Imports Xunit
 
 ''' <summary>
-''' CSV logs written with MeasuredDataset.Write are read back through the program's own path,
-''' MeasurementsReader (003) over 004's TextReader, behind its modal progress form.
+''' CSV logs: the main window opens one into the list window, which sorts and saves it; logs are
+''' read back through the program's own path, MeasurementsReader (003) over 004's TextReader,
+''' behind its modal progress form.
 ''' </summary>
 Public Class LogFileTests
     Private Const Title As String = "Open log"
@@ -38,31 +39,51 @@ Public Class LogFileTests
     End Function
 
     <Fact>
-    Public Sub OneAndTwoProbeRecordsComeBackThroughTheReader()
-        Dim records = Enumerable.Range(0, 25).Select(
-            Function(i) New MeasuredDataset(-40.5 + i * 7.3, CType(i Mod 7, Thermocouple), If(i Mod 4 = 1, Double.NaN, 100 - i * 0.5), CType((i + 3) Mod 7, Thermocouple), #12/31/2023 11:59:30 PM#.AddSeconds(i * 61))).ToList()
-        Dim file = WriteLog(Sub(w) records.ForEach(Sub(r) r.Write(w)))
+    Public Sub TheListOpensSortsByColumnAndSavesTheLog()
+        ' T1 out of order, one T2 missing; one and two decimals as the meter gives them.
+        Dim records = {New MeasuredDataset(25.3, Thermocouple.K, 30.1, Thermocouple.J, #1/2/2024 10:00:00 AM#),
+                       New MeasuredDataset(-40.5, Thermocouple.T, Double.NaN, Thermocouple.K, #1/2/2024 10:01:00 AM#),
+                       New MeasuredDataset(310.2, Thermocouple.R, 12.0, Thermocouple.E, #1/2/2024 10:02:00 AM#),
+                       New MeasuredDataset(0.4, Thermocouple.N, -5.5, Thermocouple.S, #1/2/2024 10:03:00 AM#)}
+        Dim file = WriteLog(Sub(w) Array.ForEach(records, Sub(r) r.Write(w)))
+        Dim saved = Path.Combine(Path.GetTempPath(), "saved-" & Guid.NewGuid().ToString("N") & ".csv")
         Try
-            Dim watch As ModalWatch = Nothing, dataErrors As Integer
-            Dim got = ReadLog(file, watch, dataErrors)
-            Assert.False(watch.Expired, "the progress form was still open at the deadline")
-            Assert.Empty(watch.Picked)
+            WithMainWindow(New MeasuredDataset() {},
+                Sub(main, meter, lines)
+                    Using watch As New ModalWatch(15000, AddressOf IsFileDialog, Sub(f) AnswerFileDialog(f, file))
+                        Item(main, "OpenToolStripButton").PerformClick()
+                    End Using
+                    Dim list = MeasurementsGetter.MeasurementsListForm
+                    Dim view = Find(Of ListView)(list, "MeasurementsListView")
+                    Dim t1Column = view.Columns.Cast(Of ColumnHeader)().First(Function(c) CInt(c.Tag) = 2).Index
+                    Dim numbers = Function() String.Join(" ", Enumerable.Range(0, view.VirtualListSize).Select(Function(i) view.Items(i).Text))
+                    Assert.Equal("1 2 3 4", numbers())
+                    Raise(view, "OnColumnClick", New ColumnClickEventArgs(t1Column))
+                    Assert.Equal("2 4 1 3", numbers())
+                    Raise(view, "OnColumnClick", New ColumnClickEventArgs(t1Column))
+                    Assert.Equal("3 1 4 2", numbers())
+
+                    Using watch As New ModalWatch(15000, AddressOf IsFileDialog, Sub(f) AnswerFileDialog(f, saved))
+                        Item(list, "SaveToolStripButton").PerformClick()
+                    End Using
+                    list.Close()
+                End Sub)
+
+            Dim watchRead As ModalWatch = Nothing, dataErrors As Integer
+            Dim got = ReadLog(saved, watchRead, dataErrors)
             Assert.Equal(0, dataErrors)
-            Assert.NotNull(got)
-            Assert.Equal(records.Count, got.Count)
-            For i = 0 To records.Count - 1
+            Assert.Equal(records.Length, got.Count)
+            For i = 0 To records.Length - 1
                 Dim want = records(i), have = DirectCast(got(i), MeasuredDataset)
                 Assert.Equal(want.DateTime, have.DateTime)
                 Assert.Equal(want.T1.Value.Value, have.T1.Value.Value, 6)
                 Assert.Equal(want.T1.Type, have.T1.Type)
-                Assert.Equal(want.T2.Useless, have.T2.Useless)
-                If want.T2.Useful Then
-                    Assert.Equal(want.T2.Value.Value, have.T2.Value.Value, 6)
-                    Assert.Equal(want.T2.Type, have.T2.Type)
-                End If
+                ' The list treats the whole log as single input when one T2 is missing.
+                Assert.True(have.T2.Useless)
             Next
         Finally
             IO.File.Delete(file)
+            IO.File.Delete(saved)
         End Try
     End Sub
 

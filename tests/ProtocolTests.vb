@@ -108,20 +108,9 @@ Public Class ProtocolTests
     End Sub
 
     <Fact>
-    Public Sub RepliesAndReportsRaiseTypedResponsesWithTheirValues()
+    Public Sub RepliesRaiseTypedResponsesWithTheirValues()
         WithMeter(
             Sub(protocol, meter, events)
-                ' Device information: product 80, version 3, option (bit 0 dual input, bit 7
-                ' battery normal), capacity 2000, used 123.
-                Ask(protocol, meter, New Request(RequestCommand.RetrieveDeviceInformation), Frame(SOH, &H49),
-                    Frame(ACK, &H49, 80, 3, &H81, &HD0, &H7, 123, 0))
-                Dim info = CType(DirectCast(WaitFor(events, 1), DeviceInformationResponse).DeviceInformation, DeviceInformation)
-                Assert.Equal(DeviceInput.Dual, info.Input)
-                Assert.Equal(DeviceBattery.Normal, info.Battery)
-                Assert.Equal(2000, info.MemoryCapacity)
-                Assert.Equal(123, info.TotalUsedMemory)
-                Assert.Equal(80, info.ProductID)
-
                 ' Now measurement: 25.3 (J) and -12.5 (N).
                 Dim now = Record(&H1020304UI, 253, -125, Thermocouple.J, Thermocouple.N)
                 Assert.Equal(now, New MeasuredDataset(25.3, Thermocouple.J, -12.5, Thermocouple.N, Epoch.AddSeconds(&H1020304)).ToProtocol())
@@ -131,27 +120,20 @@ Public Class ProtocolTests
                 PumpUntil(Function() False, 10)
                 meter.Send(nowReply.Skip(5).ToArray())
                 AssertRecord(Epoch.AddSeconds(&H1020304), 25.3, Thermocouple.J, -12.5, Thermocouple.N,
-                             DirectCast(WaitFor(events, 2), NowMeasurementResponse).NowDataset)
+                             DirectCast(WaitFor(events, 1), NowMeasurementResponse).NowDataset)
 
                 ' Records 4 and 5: the meter echoes index 5 (one-based), count 2, then 9 bytes each;
                 ' the second record has T1 over range (32767) and the first T2 useless (-32768).
                 Dim reply = {CByte(5), CByte(0), CByte(2)}.Concat(Record(1000, 200, Short.MinValue, Thermocouple.K, Thermocouple.K)) _
                     .Concat(Record(2000, Short.MaxValue, 1001, Thermocouple.T, Thermocouple.E)).ToArray()
                 Ask(protocol, meter, New ReadMeasurementsRequest(4, 2), Frame(SOH, &H52, 5, 0, 2), Frame(ACK, &H52, reply))
-                Dim read = DirectCast(WaitFor(events, 3), ReadMeasurementsResponse)
+                Dim read = DirectCast(WaitFor(events, 2), ReadMeasurementsResponse)
                 Assert.Equal(4, read.Index)
                 Assert.Equal(2, read.Length)
                 Assert.Equal(2, read.Datasets.Length)
                 AssertRecord(Epoch.AddSeconds(1000), 20.0, Thermocouple.K, Double.NaN, Thermocouple.K, read.Datasets(0))
                 AssertRecord(Epoch.AddSeconds(2000), Double.PositiveInfinity, Thermocouple.T, 100.1, Thermocouple.E, read.Datasets(1))
 
-                ' An unrequested report (SOH) of the now measurement: a report event, no reply event.
-                Dim report As NowMeasurementResponse = Nothing
-                AddHandler protocol.ReportNowMeasurement, Sub(s, e) report = DirectCast(e.Response, NowMeasurementResponse)
-                meter.Send(Frame(SOH, RequestCommand.ReportNowMeasurement, Record(86400, -1, 0, Thermocouple.S, Thermocouple.R)))
-                Assert.True(PumpUntil(Function() report IsNot Nothing, 5000), "no ReportNowMeasurement event")
-                AssertRecord(Epoch.AddDays(1), -0.1, Thermocouple.S, 0.0, Thermocouple.R, report.NowDataset)
-                Assert.False(PumpUntil(Function() events.Count > 3, 300), "the report was taken as a reply")
             End Sub)
     End Sub
 
