@@ -41,14 +41,7 @@ Public Class AutoRecordTests
                                   index = recorder.Index
                               End Using
                           End Sub)
-            Dim lines = New List(Of MeasuredDataset)
-            Using reader As New StreamReader(file, System.Text.Encoding.Default)
-                Do
-                    Dim line = MeasuredDataset.Read(reader)
-                    If line Is Nothing Then Exit Do
-                    lines.Add(line)
-                Loop
-            End Using
+            Dim lines = MeterStandIn.StandInMeter.LoadLog(file)
             Assert.Equal(3, recorded.Count)
             Assert.Equal(3, index)
             Assert.Equal(3, lines.Count)

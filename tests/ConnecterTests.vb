@@ -3,8 +3,6 @@ Imports System.Net.Sockets
 Imports Selverix.Communication
 Imports Selverix.Devices.Communication
 Imports Selverix.Devices.Communication.Requests
-Imports Selverix.Devices.Measurements
-Imports Selverix.Devices.Measurements.Temperature
 Imports Xunit
 
 ''' <summary>
@@ -40,7 +38,7 @@ Public Class ConnecterTests
 
     <Fact>
     Public Sub FindsTheMeterOnTheSecondCheckedPortAndStaysOnline()
-        Dim records = Enumerable.Range(0, 7).Select(Function(i) New MeasuredDataset(20 + i, Thermocouple.K, 30, Thermocouple.J, #1/2/2024 10:00:00 AM#.AddMinutes(i))).ToList()
+        Dim records = Harness.Records(7)
         Dim meterPort As String = Nothing, deadCom = DeadPort()
         Dim meter = StartMeter(records, meterPort)
         Try

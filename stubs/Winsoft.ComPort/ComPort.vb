@@ -5,7 +5,6 @@
 ' It also stands in for Windows' list of serial ports: when this component is first used it
 ' patches System.IO.Ports.SerialPort.GetPortNames (with Harmony) to return the configured COM
 ' names whose meter stand-in answers at that moment; Mono on Linux would list /dev/tty paths.
-Imports System.Net
 Imports System.Net.Sockets
 Imports System.Reflection
 Imports System.Threading
@@ -116,14 +115,8 @@ Namespace Global.Winsoft.ComPort
                 Dim colon = address.LastIndexOf(":"c)
                 Dim host = address.Substring(0, colon).Trim()
                 Dim port = CInt(address.Substring(colon + 1))
-                Dim ip As IPAddress = Nothing
-                If IPAddress.TryParse(host, ip) Then
-                    client = New TcpClient(ip.AddressFamily)
-                    If Not client.ConnectAsync(ip, port).Wait(timeout) Then Throw New TimeoutException()
-                Else
-                    client = New TcpClient()
-                    If Not client.ConnectAsync(host, port).Wait(timeout) Then Throw New TimeoutException()
-                End If
+                client = New TcpClient()
+                If Not client.ConnectAsync(host, port).Wait(timeout) Then Throw New TimeoutException()
                 client.NoDelay = True
                 Return client
             Catch
