@@ -59,6 +59,26 @@ Public Class AutoRecordTests
     End Sub
 
     <Fact>
+    Public Sub TheMainWindowRecordsToOneFileAtATime()
+        Dim file = Path.Combine(Path.GetTempPath(), "window-" & Guid.NewGuid().ToString("N") & ".csv")
+        Try
+            WithMainWindow(Records(1),
+                Sub(main, meter, lines)
+                    Using watch As New ModalWatch(15000, AddressOf IsFileDialog, Sub(f) AnswerFileDialog(f, file))
+                        Item(main, "StartRecordingToolStripButton").PerformClick()
+                    End Using
+                    ' Start is off while recording, so no second recorder replaces this one.
+                    Assert.False(Item(main, "StartRecordingToolStripButton").Enabled)
+                    Assert.True(Item(main, "StopRecordingToolStripButton").Enabled)
+                    Item(main, "StopRecordingToolStripButton").PerformClick()
+                    Assert.True(Item(main, "StartRecordingToolStripButton").Enabled)
+                End Sub)
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AFileInAMissingFolderRaisesOpenFileErrorAndRecordsNothing()
         Dim file = Path.Combine(Path.GetTempPath(), "missing-" & Guid.NewGuid().ToString("N"), "log.csv")
         Dim errors As New List(Of Selverix.Errors.ErrorEventArgs)

@@ -45,6 +45,10 @@ Public Class LogFileTests
                        New MeasuredDataset(-40.5, Thermocouple.T, Double.NaN, Thermocouple.K, #1/2/2024 10:01:00 AM#),
                        New MeasuredDataset(310.2, Thermocouple.R, 12.0, Thermocouple.E, #1/2/2024 10:02:00 AM#),
                        New MeasuredDataset(0.4, Thermocouple.N, -5.5, Thermocouple.S, #1/2/2024 10:03:00 AM#)}
+        ' Written, listed and read back where the decimal separator is a comma.
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Globalization.CultureInfo.DefaultThreadCurrentCulture = New Globalization.CultureInfo("de-DE")
+        Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.DefaultThreadCurrentCulture
         Dim file = WriteLog(Sub(w) Array.ForEach(records, Sub(r) r.Write(w)))
         Dim saved = Path.Combine(Path.GetTempPath(), "saved-" & Guid.NewGuid().ToString("N") & ".csv")
         Try
@@ -82,6 +86,8 @@ Public Class LogFileTests
                 Assert.True(have.T2.Useless)
             Next
         Finally
+            Globalization.CultureInfo.DefaultThreadCurrentCulture = Nothing
+            Threading.Thread.CurrentThread.CurrentCulture = culture
             IO.File.Delete(file)
             IO.File.Delete(saved)
         End Try

@@ -26,13 +26,14 @@ Public Class OptionsTests
                 End SyncLock
 
                 Dim boxes = {"T1HighAlarm", "T1LowAlarm", "T2HighAlarm", "T2LowAlarm", "T1Offset", "T2Offset"}
-                Dim shown As String = Nothing, interval As Date
+                Dim shown As String = Nothing, interval As Date, port As String = Nothing
                 ' The auto-record setting is the last one the dialog reads.
                 Using watch As New ModalWatch(15000,
                     Function(f) TypeOf f Is OptionsForm AndAlso Find(Of CheckBox)(f, "MeterAutoLoggingCheckBox").Checked,
                     Sub(f)
                         shown = String.Join(" ", boxes.Select(Function(name) Find(Of NumericUpDown)(f, name & "NumericUpDown").Value))
                         interval = Find(Of DateTimePicker)(f, "MeterAutoRecordIntervalDateTimePicker").Value
+                        port = Find(Of ComboBox)(f, "SerialPortComboBox").Text
                         Find(Of NumericUpDown)(f, "T1HighAlarmNumericUpDown").Value = 80D
                         Find(Of Windows.Forms.Button)(f, "OkButton").PerformClick()
                     End Sub)
@@ -41,6 +42,9 @@ Public Class OptionsTests
                 End Using
                 Assert.Equal("123.4 -20.2 200 10 1.5 -2.3", shown)
                 Assert.Equal(New TimeSpan(0, 5, 0), interval.TimeOfDay)
+                ' The meter's own port is listed although it is in use, and OK keeps it.
+                Assert.Equal(main.Meter.Protocol.PortName, port)
+                Assert.Equal(port, ProgramSettings()("PortName"))
 
                 Dim sent As List(Of String)
                 SyncLock lines

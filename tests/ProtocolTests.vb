@@ -114,9 +114,10 @@ Public Class ProtocolTests
                 ' Now measurement: 25.3 (J) and -12.5 (N).
                 Dim now = Record(&H1020304UI, 253, -125, Thermocouple.J, Thermocouple.N)
                 Assert.Equal(now, New MeasuredDataset(25.3, Thermocouple.J, -12.5, Thermocouple.N, Epoch.AddSeconds(&H1020304)).ToProtocol())
-                ' Sent in two parts, as a serial port delivers bytes; the receiver keeps its state.
+                ' Sent in two parts, as a serial port delivers bytes, after a stray byte; the
+                ' receiver keeps its state and skips the stray byte, CRC and all.
                 Dim nowReply = Frame(ACK, &H4E, now)
-                Ask(protocol, meter, New Request(RequestCommand.QueryNowMeasurement), Frame(SOH, &H4E), nowReply.Take(5).ToArray())
+                Ask(protocol, meter, New Request(RequestCommand.QueryNowMeasurement), Frame(SOH, &H4E), {CByte(&H55)}.Concat(nowReply.Take(5)).ToArray())
                 PumpUntil(Function() False, 10)
                 meter.Send(nowReply.Skip(5).ToArray())
                 AssertRecord(Epoch.AddSeconds(&H1020304), 25.3, Thermocouple.J, -12.5, Thermocouple.N,
@@ -134,6 +135,10 @@ Public Class ProtocolTests
                 AssertRecord(Epoch.AddSeconds(1000), 20.0, Thermocouple.K, Double.NaN, Thermocouple.K, read.Datasets(0))
                 AssertRecord(Epoch.AddSeconds(2000), Double.PositiveInfinity, Thermocouple.T, 100.1, Thermocouple.E, read.Datasets(1))
 
+                ' An unrequested display report raises ReportDisplayData.
+                AddHandler protocol.ReportDisplayData, Sub(s, e) events.Add(e.Response)
+                meter.Send(Frame(SOH, &H47, New Byte(DisplayDataResponse.MessageLength - 1) {}))
+                Assert.IsType(Of DisplayDataResponse)(WaitFor(events, 3))
             End Sub)
     End Sub
 
@@ -142,7 +147,7 @@ Public Class ProtocolTests
         WithMeter(
             Sub(protocol, meter, events)
                 ' A bad CRC: no event; the request is still awaited, so the good reply then counts.
-                Dim good = Frame(ACK, &H49, 80, 3, 0, &H10, &H0, 5, 0)
+                Dim good = Frame(ACK, &H49, 80, 3, 0, &H40, &H9C, 5, 0)
                 Dim bad = good.ToArray()
                 bad(bad.Length - 1) = CByte(bad(bad.Length - 1) Xor &H5A)
                 Ask(protocol, meter, New Request(RequestCommand.RetrieveDeviceInformation), Frame(SOH, &H49), bad)
@@ -151,6 +156,7 @@ Public Class ProtocolTests
                 Dim info = DirectCast(WaitFor(events, 1), DeviceInformationResponse).DeviceInformation
                 Assert.Equal(DeviceInput.Single, CType(info, DeviceInformation).Input)
                 Assert.Equal(5, info.TotalUsedMemory)
+                Assert.Equal(40000, info.MemoryCapacity)
 
                 ' A read reply that echoes the request's own index 2 instead of 3: dropped.
                 Dim records = Record(60, 1, 2, Thermocouple.K, Thermocouple.J).Concat(Record(120, 3, 4, Thermocouple.K, Thermocouple.J)).ToArray()

@@ -69,10 +69,10 @@ Public Structure DeviceInformation
             Dim t As Int32 = sourceArray(ProtocolIndex_O)
             reVal.Input = Ixbetra.Utilities.Bitwise.ExtractBitsRL(t, StartBIT_O_DIN, BitCOUNT_O_DIN)
             reVal.Battery = Ixbetra.Utilities.Bitwise.ExtractBitsRL(t, StartBIT_O_BAT, BitCOUNT_O_BAT)
-            ' Both memory fields are read as signed Int16, so they range from −32768 to 32767. For
-            ' example, the raw bytes FF FF give −1.
-            reVal.MemoryCapacity = BitConverter.ToInt16(sourceArray, ProtocolIndex_X)
-            reVal.TotalUsedMemory = BitConverter.ToInt16(sourceArray, ProtocolIndex_N)
+            ' Both memory fields are read as unsigned UInt16, so they range from 0 to 65535. For
+            ' example, the raw bytes FF FF give 65535.
+            reVal.MemoryCapacity = BitConverter.ToUInt16(sourceArray, ProtocolIndex_X)
+            reVal.TotalUsedMemory = BitConverter.ToUInt16(sourceArray, ProtocolIndex_N)
             Return reVal
         Catch ex As Exception
             Throw

@@ -78,9 +78,9 @@ Public Class Meter
     'IDisposable
     Protected Overridable Sub Dispose(disposing As Boolean)
 
-        ' The Protocol is disposed at most once. Later calls do nothing.
+        ' The Protocol, when there is one, is disposed at most once. Later calls do nothing.
         If Not Me.disposedValue Then
-            If disposing Then
+            If disposing AndAlso Me.Protocol IsNot Nothing Then
                 Me.Protocol.Dispose()
             End If
         End If

@@ -68,7 +68,8 @@ Public Class TimePeriodSelector
     Friend Class TimePeriodSelectorDesigner : Inherits ControlDesigner
         Public Overrides ReadOnly Property SelectionRules As SelectionRules
             Get
-                Return SelectionRules.Moveable _
+                Return SelectionRules.Visible _
+                    Or SelectionRules.Moveable _
                     Or SelectionRules.LeftSizeable _
                     Or SelectionRules.RightSizeable
             End Get

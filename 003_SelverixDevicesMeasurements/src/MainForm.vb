@@ -146,8 +146,8 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Download and Erase need a connection and at least one stored record. Connect is disabled
-    ''' only while a search is running.
+    ''' Download and Erase need a connection and at least one stored record. Start recording is
+    ''' disabled while recording, and Connect only while a search is running.
     ''' </summary>
     Public Sub CheckToolsBAR_ALL()
         OpenEnabled = True
@@ -155,6 +155,8 @@ Partial Public Class MainForm
         ViewChartEnabled = IsOnline
 
         OptionsEnabled = True
+
+        StartLoggingEnabled = Not IsAutoRecordActive
 
         StopLoggingEnabled = IsAutoRecordActive
 
@@ -782,7 +784,6 @@ Partial Public Class MainForm
         ' taking a fresh port snapshot.
         MonitorPortTimer.Stop()
         Me.Cursor = Cursors.WaitCursor
-        CheckToolsBAR_ALL()
         ShowStatusBAR_Message(Selverix.Text.FindAndConnectDevice & "...")
 
         ' The previous Connecter is unhooked before it is told to disconnect. That way its late
@@ -799,6 +800,8 @@ Partial Public Class MainForm
         Connecter = New Connecter(Meter.Protocol, checkedPorts, New Selverix.Devices.Communication.Requests.Request(RequestCommand.RetrieveDeviceInformation))
         AddHandlerToConnecter()
         Connecter.Connect(priorPort)
+        ' The tools are set once the search runs, so Connect is disabled for it.
+        CheckToolsBAR_ALL()
     End Sub
 
     Private Sub Disconnect()
@@ -896,7 +899,8 @@ Partial Public Class MainForm
                 rect = New Rectangle(ButtonImage(i).Location.X - 4, ButtonImage(i).Location.Y - 4, MeterButtonSize.Width + offset + 2, MeterButtonSize.Height + offset + 2)
                 path = RoundRect.GetPath(rect, radius)
 
-                e.Graphics.FillPath(New SolidBrush(Color.DimGray), path)
+                e.Graphics.FillPath(Brushes.DimGray, path)
+                path.Dispose()
             End If
         Next
     End Sub

@@ -185,6 +185,8 @@ Partial Public Class MeasurementsGraphForm
     Private DeviceProtocol As Selverix.Devices.Communication.Protocol
 
     Public Sub BeginRealTimeGraph(ByVal protocol As Selverix.Devices.Communication.Protocol)
+        ' The handler comes off the previous protocol before another takes its place.
+        RemoveHandlerFromProtocol()
         DeviceProtocol = protocol
 
         BeginRealTimeGraph()

@@ -244,6 +244,9 @@ Public Class MeasurementsListForm
             ListHelper = New DatasetListViewHelper(Of KeyValuePair(Of Integer, MeasuredDataset))(MeasurementsListView, names, My.Settings.ListColumnWidth, My.Settings.ListItemDisplayOrder, My.Settings.ListItemVisible)
 
             MeasurementsListView.VirtualListSize = 0
+            ' The new columns show the Item column ascending, and the rows are sorted so.
+            ListItemSortColumn = ListColumn.Item
+            ListItemSortOrder = SortOrder.Ascending
             ListHelper.MakeListColumns(0, SortOrder.Ascending)
 
             ' A negative saved X or width is not applied, so the designer's placement is kept.

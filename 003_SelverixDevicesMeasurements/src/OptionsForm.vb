@@ -828,13 +828,13 @@ NextStep:
 
     Private Sub OptionsForm_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         Me.AutoPortCheckBox.Checked = My.Settings.AutoPort
-        ' Only ports that can be opened right now are listed. The saved port is selected only when
-        ' it is among them.
+        ' Only ports that can be opened right now are listed, and the port the meter is connected
+        ' on. The saved port is selected only when it is among them.
         Dim portNames As String() = SerialPort.GetPortNames()
         Dim portProtocol = New Selverix.Communication.Protocol()
         If (portNames IsNot Nothing AndAlso portNames.Length > 0) Then
             For i As Integer = 0 To portNames.Length - 1 Step 1
-                If (portProtocol.OpenPort(portNames(i))) Then
+                If (portProtocol.OpenPort(portNames(i))) OrElse (Me.IsOnline AndAlso portNames(i) = Me.Protocol.PortName) Then
                     Me.SerialPortComboBox.Items.Add(portNames(i))
                     If (portNames(i) = My.Settings.PortName) Then
                         Me.SerialPortComboBox.SelectedIndex = Me.SerialPortComboBox.Items.Count - 1
@@ -954,19 +954,17 @@ NextStep:
         Me.LogGraphYScaleMinNumericUpDown.SetUnit(unit)
         Me.LogGraphYScaleMaxNumericUpDown.SetUnit(unit)
 
-        ' Offline, the alarm and offset controls are left in their current unit; only the graph
-        ' scales are converted.
-        If IsOnline Then
-            Me.T1HighAlarmNumericUpDown.SetUnit(unit)
-            Me.T1LowAlarmNumericUpDown.SetUnit(unit)
-            Me.T2HighAlarmNumericUpDown.SetUnit(unit)
-            Me.T2LowAlarmNumericUpDown.SetUnit(unit)
+        ' The alarm and offset controls follow offline too, so the meter's values read when it
+        ' comes online show in the unit their labels name.
+        Me.T1HighAlarmNumericUpDown.SetUnit(unit)
+        Me.T1LowAlarmNumericUpDown.SetUnit(unit)
+        Me.T2HighAlarmNumericUpDown.SetUnit(unit)
+        Me.T2LowAlarmNumericUpDown.SetUnit(unit)
 
-            Me.T1OffsetNumericUpDown.SetUnit(unit)
-            Me.T2OffsetNumericUpDown.SetUnit(unit)
+        Me.T1OffsetNumericUpDown.SetUnit(unit)
+        Me.T2OffsetNumericUpDown.SetUnit(unit)
 
 
-        End If
         Me.ApplyButton.Enabled = Me.Changed
     End Sub
 

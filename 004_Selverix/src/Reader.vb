@@ -411,8 +411,8 @@ Public MustInherit Class BinaryReader
 #Region " Override "
     Protected Overrides ReadOnly Property EndOfStream() As Boolean
         Get
-            ' PeekChar returns -1 at the end of the stream without moving the position.
-            Return (Me.p.PeekChar = -1)
+            ' The position is compared with the length, so no bytes are decoded as text.
+            Return (Me.p.BaseStream.Position >= Me.p.BaseStream.Length)
         End Get
     End Property
 

@@ -209,8 +209,8 @@ Public Class Text
         ' Example: bytes 65, 66, 0, 67 with index 0 give IndexOf 2, so the length is 2.
         toNullLength = Array.IndexOf(bytes, CType(Nothing, Byte), index) - index
         ' With no zero byte, IndexOf returns -1, so the difference is negative and maxLength is
-        ' used instead.
-        If toNullLength < 0 Then
+        ' used instead, as it is when the first zero byte lies past the field.
+        If toNullLength < 0 OrElse toNullLength > maxLength Then
             toNullLength = maxLength
         End If
         ' Bytes above 127 decode as '?' under ASCII. If index plus length runs past the array,

@@ -5,6 +5,7 @@
 ' It also stands in for Windows' list of serial ports: when this component is first used it
 ' patches System.IO.Ports.SerialPort.GetPortNames (with Harmony) to return the configured COM
 ' names whose meter stand-in answers at that moment; Mono on Linux would list /dev/tty paths.
+' As a serial port, a COM name is open at most once at a time in the process.
 Imports System.Net.Sockets
 Imports System.Reflection
 Imports System.Threading
@@ -70,6 +71,9 @@ Namespace Global.Winsoft.ComPort
         Private _Context As SynchronizationContext
         Private ReadOnly _Input As New List(Of Byte)
         Private ReadOnly _Lock As New Object
+        Private _Name As String
+        ''' <summary>The COM names open in this process.</summary>
+        Private Shared ReadOnly OpenNames As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
 
         ''' <summary>
         ''' Patches SerialPort.GetPortNames once, when this component is first used: the program
@@ -141,14 +145,23 @@ Namespace Global.Winsoft.ComPort
             Return names.ToArray()
         End Function
 
-        ''' <summary>Throws, leaving Active False, when the name is unknown or nothing answers.</summary>
+        ''' <summary>
+        ''' Throws, leaving Active False, when the name is unknown, already open or nothing answers.
+        ''' </summary>
         Public Sub Open()
             If Active Then Exit Sub
             Dim name = DeviceName.Substring(DeviceName.LastIndexOf("\"c) + 1)
             Dim address As String = Nothing
             If Not ConfiguredPorts().TryGetValue(name, address) Then Throw New IO.IOException("No such port: " & name)
+            SyncLock OpenNames
+                If Not OpenNames.Add(name) Then Throw New IO.IOException("Port in use: " & name)
+            End SyncLock
             Dim client = Connect(address, OpenTimeout)
-            If client Is Nothing Then Throw New IO.IOException("Nothing answers at " & name)
+            If client Is Nothing Then
+                Release(name)
+                Throw New IO.IOException("Nothing answers at " & name)
+            End If
+            _Name = name
             _Context = SynchronizationContext.Current
             SyncLock _Lock
                 _Input.Clear()
@@ -175,6 +188,7 @@ Namespace Global.Winsoft.ComPort
             ' The meter went away unless this port was closed on purpose.
             If Interlocked.CompareExchange(_Client, Nothing, client) Is client Then
                 client.Close()
+                Release(_Name)
                 Raise(Sub() RaiseEvent Closed(Me, EventArgs.Empty))
             End If
         End Sub
@@ -191,7 +205,16 @@ Namespace Global.Winsoft.ComPort
 
         Public Sub Close()
             Dim client = Interlocked.Exchange(_Client, Nothing)
-            If client IsNot Nothing Then client.Close()
+            If client IsNot Nothing Then
+                client.Close()
+                Release(_Name)
+            End If
+        End Sub
+
+        Private Shared Sub Release(ByVal name As String)
+            SyncLock OpenNames
+                OpenNames.Remove(name)
+            End SyncLock
         End Sub
 
         Public ReadOnly Property InputCount As Integer

@@ -122,14 +122,18 @@ Namespace Communication
 
             Me.AddHandlerToCommunicationError()
 
-            ' The first request goes out before the progress form is created.
-            Me.DownloadFirst()
-
             Me.DownloaderProgressBarForm = New ProgressBarForm()
             Dim result As DialogResult
             Using Me.DownloaderProgressBarForm
                 Me.DownloaderProgressBarForm.InitProgressBar(Text.Downloading & "...", Text.Downloading & "...")
-                result = Me.DownloaderProgressBarForm.ShowDialog(Owner)
+                ' The first request goes out once the progress form exists. A reply or an error
+                ' that ends the download before the form is shown leaves its result on the form.
+                Me.DownloadFirst()
+                If Me.Enabled Then
+                    result = Me.DownloaderProgressBarForm.ShowDialog(Owner)
+                Else
+                    result = Me.DownloaderProgressBarForm.DialogResult
+                End If
             End Using
             Me.DownloaderProgressBarForm = Nothing
             ' Clears handlers even when the form was closed by the user.

@@ -18,6 +18,10 @@ Namespace Communication
         ''' has claimed it.
         ''' </summary>
         Private SyncResponseTimer As Integer = 0
+        ''' <summary>
+        ''' The thread running the timeout handler, while it runs.
+        ''' </summary>
+        Private ResponseTimeoutThread As Thread
         Public Event ResponseTimeout As EventHandler(Of ResponseTimeOutEventArgs)
         Private WithEvents PollingRequestTimer As New System.Windows.Forms.Timer
 
@@ -79,6 +83,9 @@ Namespace Communication
         End Function
 
         Private Sub SetRequestNow(ByVal value As Requests.Request)
+            ' A running timeout handler finishes with the request it timed out before this one
+            ' replaces it.
+            StopWaitingResponse()
             If (Not value Is Nothing) AndAlso _
                value.ResponseTimeOut = 0 Then
                 '直接將該request清掉
@@ -216,12 +223,10 @@ Namespace Communication
         End Sub
 
         Public Sub StopWaitingResponse()
-            ' Inside the Elapsed handler Enabled is already False. ResendRequest called from
-            ' OnResponseTimeout therefore skips this wait instead of spinning on the 1 its own
-            ' handler holds.
-            If Me.WaitResponseTimer.Enabled Then
-                Me.WaitResponseTimer.Stop()
-
+            Me.WaitResponseTimer.Stop()
+            ' The handler's own thread (ResendRequest or Clear called from OnResponseTimeout) skips
+            ' this wait instead of spinning on the 1 its own handler holds.
+            If Thread.CurrentThread IsNot ResponseTimeoutThread Then
                 ' The timer is stopped first, then this waits for a running handler to finish and
                 ' claims the flag so that a concurrent Elapsed skips.
                 While Interlocked.CompareExchange(SyncResponseTimer, -1, 0) <> 0
@@ -238,7 +243,9 @@ Namespace Communication
             Dim p As Integer = Threading.Interlocked.CompareExchange(SyncResponseTimer, &H1, &H0)
 
             If p = 0 Then
+                ResponseTimeoutThread = Thread.CurrentThread
                 OnResponseTimeout()
+                ResponseTimeoutThread = Nothing
                 SyncResponseTimer = 0
             End If
         End Sub

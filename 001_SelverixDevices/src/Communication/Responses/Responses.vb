@@ -402,7 +402,7 @@ Namespace Communication.Responses
 			Try
 				Dim pMessage() As Byte = Me.Message.ToArray
 
-				Me._Index = BitConverter.ToInt32(pMessage, MessageINDEX_Index) - 1
+				Me._Index = BitConverter.ToInt16(pMessage, MessageINDEX_Index) - 1
 				Me._Length = pMessage(MessageINDEX_m)
 			Catch ex As Exception
 			End Try

@@ -212,8 +212,9 @@ Namespace Communication.Responses
             destination._ReceivingProcedures = Me._ReceivingProcedures
             ' Store the start identifier. 
             destination._StartIdentifier = Me._StartIdentifier
-            ' Store the message. 
+            ' Store the message, and how far it has been collected. 
             Me._Message.WriteTo(destination._Message)
+            destination._Message.Position = Me._Message.Position
         End Sub
 #End Region
 
@@ -239,10 +240,11 @@ Namespace Communication.Responses
             ByVal identifire As StartIdentifier)
 #Region " Check Start Identifier "
             ' Any byte other than SOH, ACK, NAK or CAN leaves the step unchanged, so the next byte
-            ' is again tried as a start identifier.
+            ' is again tried as a start identifier; the skipped byte is taken out of the CRC.
             Select Case identifire
                 Case StartIdentifier.SOH, StartIdentifier.ACK, StartIdentifier.NAK, StartIdentifier.CAN
                 Case Else
+                    _CRC = 0
                     GoTo Ending
             End Select
 #End Region

@@ -192,15 +192,15 @@ Public NotInheritable Class MeasurementProperty
 
     ''' <summary>
     ''' Divides by the prefix rate before formatting: with rate 1000 and 2 decimal places, 1500
-    ''' prints as "1.50 " followed by symbol and unit. The "f" format uses the current culture's
-    ''' decimal separator.
+    ''' prints as "1.50 " followed by symbol and unit. The "f" format always uses a point, as Get
+    ''' reads it back, whatever the current culture.
     ''' </summary>
     Public Function ToString(ByVal value As Double, ByVal decimalPlaces As Integer, ByVal unitPrefix As Integer, ByVal unit As String) As String
         Try
             If IsCalculable(value) Then
                 Dim rate As Double = PrefixRate(unitPrefix)
                 If rate <> 1 Then value /= rate
-                Return String.Format("{0:f" & decimalPlaces & "} {1}{2}", value, PrefixSymbol(unitPrefix), unit)
+                Return String.Format(Globalization.CultureInfo.InvariantCulture, "{0:f" & decimalPlaces & "} {1}{2}", value, PrefixSymbol(unitPrefix), unit)
             End If
             ' Non-finite values print their marker text, without a unit.
             Return ToString(value, decimalPlaces, "")
@@ -220,7 +220,7 @@ Public NotInheritable Class MeasurementProperty
             If IsOverload(value) Then Return OverloadText
             If IsUnderload(value) Then Return UnderloadText
             If IsUseless(value) Then Return UselessText
-            Return String.Format("{0:f" & decimalPlace & "} {1}", value, unit)
+            Return String.Format(Globalization.CultureInfo.InvariantCulture, "{0:f" & decimalPlace & "} {1}", value, unit)
         Catch ex As Exception
             Throw
         End Try
@@ -301,7 +301,7 @@ Public NotInheritable Class MeasurementProperty
             If _PrefixRgx(prefix) Is Nothing Then
                 ' The pattern is unanchored, so leading text is skipped. Symbol and unit go in as
                 ' regex syntax. With no symbol and unit "V": "-?\d+\.?\d* * *(v|V)".
-                Dim rgxString As String = String.Format("-?\d+\.?\d* *{0} *({1}|{2})", symbol, unit.ToLower(), unit.ToUpper())
+                Dim rgxString As String = String.Format("-?\d+\.?\d* *{0} *({1}|{2})", symbol.ToUpper(), unit.ToLower(), unit.ToUpper())
                 _PrefixRgx(prefix) = New Regex(rgxString)
             End If
             Dim rgxMatch As Match = _PrefixRgx(prefix).Match(strValue)
@@ -313,7 +313,7 @@ Public NotInheritable Class MeasurementProperty
                 rgxMatch = rgxNumber.Match(strValue)
                 If rgxMatch.Success Then
                     strValue = strValue.Remove(rgxMatch.Index + 1)
-                    d = Double.Parse(strValue)
+                    d = Double.Parse(strValue, Globalization.CultureInfo.InvariantCulture)
                     If TotalPrefix > 0 Then d *= PrefixRate(prefix)
                 Else : Throw New ArgumentException()
                 End If
@@ -323,7 +323,7 @@ Public NotInheritable Class MeasurementProperty
             Dim range As Integer = 0
             ' With zero or one range entries the range stays 0 and strRange is not read.
             If Me.RangeData IsNot Nothing AndAlso Me.RangeData.Length > 1 Then
-                strRange = strRange.Trim().ToUpper()
+                strRange = strRange.Replace(" ", "").ToLower()
                 If String.IsNullOrEmpty(strRange) Then
                     ' Counts digits after the point: "12.50" has length 5 with the point at 2,
                     ' giving 2.
@@ -345,8 +345,8 @@ Public NotInheritable Class MeasurementProperty
 
                 Else
                     range = -1
-                    ' The first NameCompare equal to the trimmed, upper-cased text wins; no match
-                    ' throws ArgumentException.
+                    ' The first NameCompare equal to the text without spaces, lowered as
+                    ' NameCompare is, wins; no match throws ArgumentException.
                     For i As Integer = 0 To Me.RangeData.Length - 1
                         If strRange = Me.RangeData(i).NameCompare Then
                             range = i
@@ -420,10 +420,11 @@ Public NotInheritable Class MeasurementProperty
                 Case Else
                     Dim exponentOf10 As Integer = 0
                     If TotalPrefix > 0 Then exponentOf10 = PrefixExponentOf10(prefix)
-                    ' Inverse of ToProtocol: 1234 with 3 places and exponent 0 gives 1.234.
-                    ' Rounding to decimalPlace removes binary error from the power of 10;
-                    ' Math.Round throws unless this is between 0 and 15.
-                    Dim d As Double = Math.Round(valuePF * Math.Pow(10, -decimalPlace + exponentOf10), decimalPlace)
+                    ' Inverse of ToProtocol: 1234 with 3 places and exponent 0 gives 1.234, and
+                    ' with 2 places and exponent -3 gives 0.01234. Rounding to the digits the
+                    ' scaling leaves removes binary error from the power of 10; Math.Round throws
+                    ' unless this is between 0 and 15.
+                    Dim d As Double = Math.Round(valuePF * Math.Pow(10, -decimalPlace + exponentOf10), Math.Max(decimalPlace, decimalPlace - exponentOf10))
                     Return d
             End Select
         Catch ex As Exception
