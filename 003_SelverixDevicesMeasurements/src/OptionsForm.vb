@@ -964,7 +964,6 @@ NextStep:
         Me.T1OffsetNumericUpDown.SetUnit(unit)
         Me.T2OffsetNumericUpDown.SetUnit(unit)
 
-
         Me.ApplyButton.Enabled = Me.Changed
     End Sub
 
