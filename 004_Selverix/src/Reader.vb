@@ -169,7 +169,7 @@ Public MustInherit Class Reader
                                           ByVal r As System.IO.BinaryReader, _
                                           ByVal fileLength As Integer) As Boolean
         Try
-            If fileLength <= 40 Then
+            If fileLength <= IO.FileHeader.Length Then
             Else
                 Dim readFileHeader As IO.FileHeader = IO.FileHeader.Read(r)
                 Select Case IO.FileHeader.Compare(readFileHeader, fileHeader)
@@ -178,7 +178,7 @@ Public MustInherit Class Reader
                         If itemLength > 0 Then
                             ' The size must match exactly. For example, 100 items of 12 bytes
                             ' with an extendLength of 8 need 40 + 1200 + 8 = 1248 bytes.
-                            If fileLength = (40 + readFileHeader.TotalItem * itemLength + extendLength) Then
+                            If fileLength = (IO.FileHeader.Length + readFileHeader.TotalItem * itemLength + extendLength) Then
                                 Return True
                             End If
                         End If

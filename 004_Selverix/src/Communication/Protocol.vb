@@ -224,14 +224,12 @@ Public Class Protocol
 #End Region
     Public ReadOnly Property BytesToRead() As Integer
         Get
-            Dim r As Integer
             Try
-                r = SerialPort.InputCount
+                Return SerialPort.InputCount
             Catch ex As Exception
                 ClosePort()
                 Return 0
             End Try
-            Return r
         End Get
     End Property
 
@@ -412,9 +410,9 @@ Public Class Protocol
     Protected Sub SendACK(ByVal command As Integer)
         ' Sending an ACK counts as a successful exchange, so the error count restarts.
         _CommunicationErrorCount = 0
-        ' Packet layout is control byte (&H6 is ASCII ACK), command, a zero byte, then the CRC
-        ' slot. The command is converted to Byte, so it must lie in 0 to 255.
-        Dim packet() As Byte = {&H6, CType(command, Byte), 0, 0}
+        ' Packet layout is control byte (ACK), command, a zero byte, then the CRC slot. The
+        ' command is converted to Byte, so it must lie in 0 to 255.
+        Dim packet() As Byte = {StartIdentifier.ACK, CType(command, Byte), 0, 0}
         ' The last byte is overwritten with the CRC, and the call is given 3, the count of bytes
         ' before it.
         packet(packet.Length - 1) = Ixbetra.CheckSum.CRC8_Dallas_1_Wire.PacketCRC(packet, packet.Length - 1)
@@ -426,8 +424,8 @@ Public Class Protocol
         If IsOnline = False Then Exit Sub
         AddCommunicationError()
         If IsOnline = False Then Exit Sub
-        ' Same four-byte layout as the ACK, with &H15 (ASCII NAK) as the control byte.
-        Dim packet() As Byte = {&H15, CType(command, Byte), 0, 0}
+        ' Same four-byte layout as the ACK, with NAK as the control byte.
+        Dim packet() As Byte = {StartIdentifier.NAK, CType(command, Byte), 0, 0}
         packet(packet.Length - 1) = Ixbetra.CheckSum.CRC8_Dallas_1_Wire.PacketCRC(packet, packet.Length - 1)
         Write(packet)
     End Sub

@@ -240,9 +240,7 @@ Namespace Communication
         ''' Runs on a thread-pool thread, not the UI thread.
         ''' </summary>
         Private Sub WaitResponseTimer_Tick(ByVal sender As Object, ByVal e As Timers.ElapsedEventArgs) Handles WaitResponseTimer.Elapsed
-            Dim p As Integer = Threading.Interlocked.CompareExchange(SyncResponseTimer, &H1, &H0)
-
-            If p = 0 Then
+            If Interlocked.CompareExchange(SyncResponseTimer, &H1, &H0) = 0 Then
                 ResponseTimeoutThread = Thread.CurrentThread
                 OnResponseTimeout()
                 ResponseTimeoutThread = Nothing

@@ -40,7 +40,7 @@ Public Class FileHeader
 
         ReDim Me.Magic2(MagicLength - 1)
         ' Magic2 is the bitwise complement of Magic1, so "A" (&H41) is stored as &HBE.
-        For i As Integer = 0 To 15
+        For i As Integer = 0 To MagicLength - 1
             Me.Magic2(i) = Me.Magic1(i) Xor &HFF
         Next
 
@@ -88,7 +88,7 @@ Public Class FileHeader
         Try
             ' Both headers need 16-byte magic arrays. Any magic mismatch returns Different before
             ' versions are looked at.
-            For i As Integer = 0 To 15
+            For i As Integer = 0 To MagicLength - 1
                 If h1.Magic1(i) <> h2.Magic1(i) Then
                     Return FileHeaderComparedResult.Different
                 End If

@@ -424,8 +424,7 @@ Public NotInheritable Class MeasurementProperty
                     ' with 2 places and exponent -3 gives 0.01234. Rounding to the digits the
                     ' scaling leaves removes binary error from the power of 10; Math.Round throws
                     ' unless this is between 0 and 15.
-                    Dim d As Double = Math.Round(valuePF * Math.Pow(10, -decimalPlace + exponentOf10), Math.Max(decimalPlace, decimalPlace - exponentOf10))
-                    Return d
+                    Return Math.Round(valuePF * Math.Pow(10, -decimalPlace + exponentOf10), Math.Max(decimalPlace, decimalPlace - exponentOf10))
             End Select
         Catch ex As Exception
             Throw
