@@ -389,7 +389,7 @@ Public MustInherit Class TextReader
 End Class
 
 ''' <summary>
-''' Reads a binary file through p. The subclass supplies the header check and ReadOne.
+''' Reads a binary file through FileReader. The subclass supplies the header check and ReadOne.
 ''' </summary>
 Public MustInherit Class BinaryReader
     Inherits Reader
@@ -400,7 +400,7 @@ Public MustInherit Class BinaryReader
 
 #Region " FileStream, BinaryReader "
     Protected FileStream As FileStream
-    Protected p As System.IO.BinaryReader
+    Protected FileReader As System.IO.BinaryReader
 #End Region
 
 #Region " Abstract methods "
@@ -412,25 +412,25 @@ Public MustInherit Class BinaryReader
     Protected Overrides ReadOnly Property EndOfStream() As Boolean
         Get
             ' The position is compared with the length, so no bytes are decoded as text.
-            Return (Me.p.BaseStream.Position >= Me.p.BaseStream.Length)
+            Return (Me.FileReader.BaseStream.Position >= Me.FileReader.BaseStream.Length)
         End Get
     End Property
 
     Protected Overrides ReadOnly Property Length() As Long
         Get
-            Return Me.p.BaseStream.Length
+            Return Me.FileReader.BaseStream.Length
         End Get
     End Property
 
     Protected Overrides ReadOnly Property Position() As Long
         Get
-            Return Me.p.BaseStream.Position
+            Return Me.FileReader.BaseStream.Position
         End Get
     End Property
 
     Protected Overrides Sub CloseReader()
-        If Not (Me.p Is Nothing) Then
-            Me.p.Close()
+        If Not (Me.FileReader Is Nothing) Then
+            Me.FileReader.Close()
         End If
     End Sub
 
@@ -440,7 +440,7 @@ Public MustInherit Class BinaryReader
             ' it.
             Me.FileStream = New FileStream(FileName, FileMode.Open, FileAccess.Read, FileShare.Read)
             '開啟檔案
-            Me.p = New System.IO.BinaryReader(Me.FileStream)
+            Me.FileReader = New System.IO.BinaryReader(Me.FileStream)
             '開啟讀取器
         Catch ex As Exception
             '異常
@@ -449,10 +449,10 @@ Public MustInherit Class BinaryReader
     End Sub
 
     Protected Overrides Sub DisposeReader()
-        If Not (Me.p Is Nothing) Then
-            ' p is closed before the FileStream it wraps is disposed.
-            Me.p.Close()
-            Me.p = Nothing
+        If Not (Me.FileReader Is Nothing) Then
+            ' FileReader is closed before the FileStream it wraps is disposed.
+            Me.FileReader.Close()
+            Me.FileReader = Nothing
         End If
         If Not (Me.FileStream Is Nothing) Then
             Me.FileStream.Dispose()

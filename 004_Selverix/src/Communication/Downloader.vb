@@ -85,7 +85,7 @@ Namespace Communication
                 ' Setting the count drives the flow. Zero shows the no-record message and stops.
                 ' Any other value moves at once from GetDeviceInformation (0) to GetDataset (1).
                 If value = 0 Then
-                    UIThread(Owner, AddressOf ItemCountFunction)
+                    UIThread(Owner, AddressOf ShowNoRecordFound)
                 Else
                     DownloadNext()
                 End If
@@ -283,7 +283,7 @@ Namespace Communication
 #End Region
 
 #Region "UI Thread Functions"
-        Private Sub ItemCountFunction()
+        Private Sub ShowNoRecordFound()
             MsgBox(Text.NoRecordFound, MsgBoxStyle.Critical Or MsgBoxStyle.Question Or MsgBoxStyle.MsgBoxSetForeground, Me.MsgBoxTitle)
             ' Closing the form here makes Download return Nothing.
             [Stop]()
