@@ -8,7 +8,7 @@ Imports System.Windows.Forms.Design
 <Designer(GetType(TimePeriodSelector.TimePeriodSelectorDesigner))>
 Public Class TimePeriodSelector
 
-    Private Sub SelectTimePeriod_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub TimePeriodSelector_Load(sender As Object, e As EventArgs) Handles Me.Load
     End Sub
 
     ''' <summary>
