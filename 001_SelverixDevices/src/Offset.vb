@@ -117,10 +117,8 @@ Public Structure Offset
 
         Try
 
-            Dim ret As New Offset(Measurements.Temperature.TemperatureValue.FromProtocol(BitConverter.ToInt16(protocolBytes, index + ProtocolINDEX_T1)),
-                                     Measurements.Temperature.TemperatureValue.FromProtocol(BitConverter.ToInt16(protocolBytes, index + ProtocolINDEX_T2)))
-
-            Return ret
+            Return New Offset(Measurements.Temperature.TemperatureValue.FromProtocol(BitConverter.ToInt16(protocolBytes, index + ProtocolINDEX_T1)),
+                              Measurements.Temperature.TemperatureValue.FromProtocol(BitConverter.ToInt16(protocolBytes, index + ProtocolINDEX_T2)))
 
         Catch ex As Exception
             Throw

@@ -17,23 +17,22 @@ Public Class Protocol
         MyBase.New(New Communication.Responses.Response)
 
 
-        ' The numeric casts pick Winsoft.ComPort enum members by their value. Changing any of them
-        ' changes link settings that the meter must match.
+        ' Changing any of these changes link settings that the meter must match.
         With Me.SerialPort
 
             .BaudRate = 19200
 
-            .Parity = CType(1, Winsoft.ComPort.Parity)
+            .Parity = Winsoft.ComPort.Parity.Odd
 
-            .DataBits = CType(5, Winsoft.ComPort.DataBits)
+            .DataBits = Winsoft.ComPort.DataBits.Bits8
 
-            .StopBits = CType(1, Winsoft.ComPort.StopBits)
+            .StopBits = Winsoft.ComPort.StopBits.OneAndHalf
 
-            .FlowControl.Dtr = CType(2, Winsoft.ComPort.DtrControl)
+            .FlowControl.Dtr = Winsoft.ComPort.DtrControl.Handshake
 
-            .FlowControl.Rts = CType(2, Winsoft.ComPort.RtsControl)
+            .FlowControl.Rts = Winsoft.ComPort.RtsControl.Handshake
 
-            .FlowControl.XOnXOff = CType(1, Winsoft.ComPort.XOnXOffControl)
+            .FlowControl.XOnXOff = Winsoft.ComPort.XOnXOffControl.Enable
 
         End With
 

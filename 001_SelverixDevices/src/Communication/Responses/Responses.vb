@@ -81,7 +81,7 @@ Namespace Communication.Responses
 	''' </summary>
 	Public Class NowMeasurementResponse : Inherits Response
 		Implements Selverix.Communication.Responses.INowDatasetResponse
-		Public Const MessageLength As Integer = 9
+		Public Const MessageLength As Integer = Measurements.MeasuredDataset.ProtocolLength
 		Public ReadOnly Property NowDataset() As IDataset Implements Selverix.Communication.Responses.INowDatasetResponse.NowDataset
 			Get
 				Return Me._NowMeasurement
@@ -96,7 +96,7 @@ Namespace Communication.Responses
 		Public Overrides Sub CopyTo(ByVal destination As Selverix.Communication.Responses.Response)
 			MyBase.CopyTo(destination)
 			' The exact type check means a subclass destination receives only the base fields.
-			If CType(destination, Object).GetType Is GetType(NowMeasurementResponse) = True Then
+			If destination.GetType Is GetType(NowMeasurementResponse) = True Then
 				Dim dDestination As NowMeasurementResponse = CType(destination, NowMeasurementResponse)
 				dDestination._NowMeasurement = Me._NowMeasurement
 			End If
@@ -167,7 +167,7 @@ Namespace Communication.Responses
 
 		Public Overrides Sub CopyTo(ByVal destination As Selverix.Communication.Responses.Response)
 			MyBase.CopyTo(destination)
-			If CType(destination, Object).GetType Is GetType(DeviceInformationResponse) = True Then
+			If destination.GetType Is GetType(DeviceInformationResponse) = True Then
 				Dim dDestination As DeviceInformationResponse = CType(destination, DeviceInformationResponse)
 				dDestination._DeviceInformation = Me._DeviceInformation
 			End If
@@ -188,7 +188,7 @@ Namespace Communication.Responses
 
 		Protected Overrides Function DecodeMessage() As Boolean
 			Try
-				Me._DeviceInformation = CType(Devices.DeviceInformation.FromProtocol(Me.Message.ToArray), IDeviceInformation)
+				Me._DeviceInformation = Devices.DeviceInformation.FromProtocol(Me.Message.ToArray)
 				Return True
 			Catch ex As Exception
 				Return False
@@ -214,7 +214,7 @@ Namespace Communication.Responses
 
 		Public Overrides Sub CopyTo(ByVal destination As Selverix.Communication.Responses.Response)
 			MyBase.CopyTo(destination)
-			If CType(destination, Object).GetType Is GetType(DateTimeResponse) = True Then
+			If destination.GetType Is GetType(DateTimeResponse) = True Then
 				Dim dDestination As DateTimeResponse = CType(destination, DateTimeResponse)
 				dDestination._DateTime = Me._DateTime
 			End If
@@ -261,7 +261,7 @@ Namespace Communication.Responses
 		''' The range is the 3-byte header plus 9 bytes per dataset, for the minimum and maximum of
 		''' ProtocolIndexRange. For example, 5 datasets need 3 + 45 = 48 bytes.
 		''' </summary>
-		Public Shared ReadOnly MessageLengthRange As New Ixbetra.Utilities.Range(Of Integer)(MessageINDEX_Dataset + (Measurements.MeasuredDataset.ProtocolIndexRange.Minimum * 9), MessageINDEX_Dataset + (Measurements.MeasuredDataset.ProtocolIndexRange.Maximum * 9))
+		Public Shared ReadOnly MessageLengthRange As New Ixbetra.Utilities.Range(Of Integer)(MessageINDEX_Dataset + (Measurements.MeasuredDataset.ProtocolIndexRange.Minimum * Measurements.MeasuredDataset.ProtocolLength), MessageINDEX_Dataset + (Measurements.MeasuredDataset.ProtocolIndexRange.Maximum * Measurements.MeasuredDataset.ProtocolLength))
 
 		Public ReadOnly Property Index() As Integer Implements Selverix.Communication.Responses.IDatasetsResponse.Index
 			Get
@@ -288,7 +288,7 @@ Namespace Communication.Responses
 
 		Public Overrides Sub CopyTo(ByVal destination As Selverix.Communication.Responses.Response)
 			MyBase.CopyTo(destination)
-			If CType(destination, Object).GetType Is GetType(ReadMeasurementsResponse) = True Then
+			If destination.GetType Is GetType(ReadMeasurementsResponse) = True Then
 				With CType(destination, ReadMeasurementsResponse)
 					._Index = Me._Index
 					._Length = Me._Length
@@ -322,14 +322,14 @@ Namespace Communication.Responses
 				' Decoding succeeds only when the echoed index and count match the request and the
 				' length fits the count exactly. Request must be a ReadMeasurementsRequest, or the
 				' cast throws and False is returned.
-				If Me._Index = CType(Me.Request, Requests.ReadMeasurementsRequest).Index AndAlso Me._Length = CType(Me.Request, Requests.ReadMeasurementsRequest).Length AndAlso Me.Message.Length = MessageLengthRange.Minimum + ((Me._Length - 1) * 9) Then
+				If Me._Index = CType(Me.Request, Requests.ReadMeasurementsRequest).Index AndAlso Me._Length = CType(Me.Request, Requests.ReadMeasurementsRequest).Length AndAlso Me.Message.Length = MessageLengthRange.Minimum + ((Me._Length - 1) * Measurements.MeasuredDataset.ProtocolLength) Then
 					ReDim Me._Measurements(Me._Length - 1)
 					Dim pIndex As Integer = MessageINDEX_Dataset
 					For i As Integer = 0 To Me.Length - 1
 						' Datasets returns the _Measurements array, so this fills the array
 						' allocated above.
 						Me.Datasets(i) = Selverix.Devices.Measurements.MeasuredDataset.FromProtocol(pMessage, pIndex)
-						pIndex += 9
+						pIndex += Measurements.MeasuredDataset.ProtocolLength
 					Next
 					Return True
 				End If
@@ -377,7 +377,7 @@ Namespace Communication.Responses
 
 		Public Overrides Sub CopyTo(ByVal destination As Selverix.Communication.Responses.Response)
 			MyBase.CopyTo(destination)
-			If CType(destination, Object).GetType Is GetType(SaveMeasurementsResponse) = True Then
+			If destination.GetType Is GetType(SaveMeasurementsResponse) = True Then
 				With CType(destination, SaveMeasurementsResponse)
 					._Index = Me._Index
 					._Length = Me._Length
@@ -429,7 +429,7 @@ Namespace Communication.Responses
 
 		Public Overrides Sub CopyTo(ByVal destination As Selverix.Communication.Responses.Response)
 			MyBase.CopyTo(destination)
-			If CType(destination, Object).GetType Is GetType(AlarmSettingsResponse) = True Then
+			If destination.GetType Is GetType(AlarmSettingsResponse) = True Then
 				With CType(destination, AlarmSettingsResponse)
 					._Alarm = Me._Alarm
 				End With
@@ -478,7 +478,7 @@ Namespace Communication.Responses
 
 		Public Overrides Sub CopyTo(ByVal destination As Selverix.Communication.Responses.Response)
 			MyBase.CopyTo(destination)
-			If CType(destination, Object).GetType Is GetType(OffsetSettingsResponse) = True Then
+			If destination.GetType Is GetType(OffsetSettingsResponse) = True Then
 				With CType(destination, OffsetSettingsResponse)
 					._Offset = Me._Offset
 				End With
@@ -527,7 +527,7 @@ Namespace Communication.Responses
 
 		Public Overrides Sub CopyTo(ByVal destination As Selverix.Communication.Responses.Response)
 			MyBase.CopyTo(destination)
-			If CType(destination, Object).GetType Is GetType(AutoRecordResponse) = True Then
+			If destination.GetType Is GetType(AutoRecordResponse) = True Then
 				With CType(destination, AutoRecordResponse)
 					._AutoRecord = Me._AutoRecord
 				End With

@@ -32,20 +32,20 @@ Namespace Measurements.Temperature
 			Get
 				If unit <> Me.Unit Then
 					Select Case Me.Unit
-						Case 0
+						Case TemperatureUnit.Celsius
 							Select Case unit
-								Case 1 : Return CelsiusToFahrenheit(Me.Value)
-								Case 2 : Return CelsiusToKelvin(Me.Value)
+								Case TemperatureUnit.Fahrenheit : Return CelsiusToFahrenheit(Me.Value)
+								Case TemperatureUnit.Kelvin : Return CelsiusToKelvin(Me.Value)
 							End Select
-						Case 1
+						Case TemperatureUnit.Fahrenheit
 							Select Case unit
-								Case 0 : Return FahrenheitToCelsius(Me.Value)
-								Case 2 : Return FahrenheitToKelvin(Me.Value)
+								Case TemperatureUnit.Celsius : Return FahrenheitToCelsius(Me.Value)
+								Case TemperatureUnit.Kelvin : Return FahrenheitToKelvin(Me.Value)
 							End Select
-						Case 2
+						Case TemperatureUnit.Kelvin
 							Select Case unit
-								Case 0 : Return KelvinToCelsius(Me.Value)
-								Case 1 : Return KelvinToFahrenheit(Me.Value)
+								Case TemperatureUnit.Celsius : Return KelvinToCelsius(Me.Value)
+								Case TemperatureUnit.Fahrenheit : Return KelvinToFahrenheit(Me.Value)
 							End Select
 					End Select
 				End If
@@ -86,7 +86,7 @@ Namespace Measurements.Temperature
 		''' This value in °C, as the protocol carries it.
 		''' </summary>
 		Public Function ToProtocol() As Integer
-			Return ToProtocol(Me.Value(0))
+			Return ToProtocol(Me.Value(TemperatureUnit.Celsius))
 		End Function
 		Public Shared Function FromProtocol(ByVal valuePF As Integer) As Double
 			Return Properties.FromProtocol(valuePF, TemperatureValue.DecimalPlace, 0)
