@@ -46,9 +46,9 @@ Public Structure AutoRecord
     ''' </summary>
     Public Shared Function FromProtocol(ByVal protocolBytes() As Byte, ByVal index As Integer) As AutoRecord
         Try
-            Dim t As UInt32 = BitConverter.ToUInt32(protocolBytes, index)
-            Return New AutoRecord(CBool(Ixbetra.Utilities.Bitwise.ExtractBitsRL(t, StartBIT_E, BitCOUNT_E)), _
-                                  Ixbetra.Utilities.Bitwise.ExtractBitsRL(t, StartBIT_T, BitCOUNT_T))
+            Dim word As UInt32 = BitConverter.ToUInt32(protocolBytes, index)
+            Return New AutoRecord(CBool(Ixbetra.Utilities.Bitwise.ExtractBitsRL(word, StartBIT_E, BitCOUNT_E)), _
+                                  Ixbetra.Utilities.Bitwise.ExtractBitsRL(word, StartBIT_T, BitCOUNT_T))
         Catch ex As Exception
             Throw
         End Try

@@ -66,9 +66,9 @@ Public Structure DeviceInformation
             Dim reVal As DeviceInformation = Nothing
             reVal.ProductID = sourceArray(ProtocolIndex_P)
             reVal.Version = sourceArray(ProtocolIndex_V)
-            Dim t As Int32 = sourceArray(ProtocolIndex_O)
-            reVal.Input = Ixbetra.Utilities.Bitwise.ExtractBitsRL(t, StartBIT_O_DIN, BitCOUNT_O_DIN)
-            reVal.Battery = Ixbetra.Utilities.Bitwise.ExtractBitsRL(t, StartBIT_O_BAT, BitCOUNT_O_BAT)
+            Dim optionByte As Int32 = sourceArray(ProtocolIndex_O)
+            reVal.Input = Ixbetra.Utilities.Bitwise.ExtractBitsRL(optionByte, StartBIT_O_DIN, BitCOUNT_O_DIN)
+            reVal.Battery = Ixbetra.Utilities.Bitwise.ExtractBitsRL(optionByte, StartBIT_O_BAT, BitCOUNT_O_BAT)
             ' Both memory fields are read as unsigned UInt16, so they range from 0 to 65535. For
             ' example, the raw bytes FF FF give 65535.
             reVal.MemoryCapacity = BitConverter.ToUInt16(sourceArray, ProtocolIndex_X)

@@ -312,7 +312,7 @@ Public Class MeasuredDataset
             Dim buf() As String = Line.Split(","c)
 
             'Convert the line to memberList...
-            If buf.Length <> 3 AndAlso buf.Length <> 5 Then Throw New OverflowException
+            If buf.Length <> FileMember.TotalMemberBySingleInput AndAlso buf.Length <> FileMember.TotalMemberByDualInput Then Throw New OverflowException
 
 
             ' CDate parses with the current culture, so the file must be read under the culture
@@ -326,7 +326,7 @@ Public Class MeasuredDataset
 
             ' On a single-input line T2 is a useless value, and t2type keeps its default of 0,
             ' which is the "K" slot.
-            If buf.Length = 3 Then
+            If buf.Length = FileMember.TotalMemberBySingleInput Then
                 t2value = TemperatureValue.Get(TemperatureValue.Properties.GetUseless())
             Else
                 t2value = TemperatureValue.Get(TemperatureValue.Properties.Get(buf(MeasuredDataset.FileMember.T2Value)))
@@ -477,11 +477,11 @@ Public Class MeasuredDataset
             Dim t2value As New TemperatureValue(TemperatureValue.FromProtocol(BitConverter.ToInt16(protocolBytes, ProtocolIndex_T2 + index)))
             Dim stamp As UInt32 = BitConverter.ToUInt32(protocolBytes, ProtocolIndex_TS + index)
 
-            Dim tmp As Integer = protocolBytes(ProtocolIndex_EXTRA + index) 'Use tmp to receive the value of &HFF
+            Dim extra As Integer = protocolBytes(ProtocolIndex_EXTRA + index)
 
             ' For example, &H61 gives T1 type 1 and T2 type 6.
-            Dim t1type As Integer = Bitwise.ExtractBitsRL(tmp, StartBIT_EXTRA_T1, BitCOUNT_EXTRA_T1)
-            Dim t2type As Integer = Bitwise.ExtractBitsRL(tmp, StartBIT_EXTRA_T2, BitCOUNT_EXTRA_T2)
+            Dim t1type As Integer = Bitwise.ExtractBitsRL(extra, StartBIT_EXTRA_T1, BitCOUNT_EXTRA_T1)
+            Dim t2type As Integer = Bitwise.ExtractBitsRL(extra, StartBIT_EXTRA_T2, BitCOUNT_EXTRA_T2)
 
             Return New MeasuredDataset(New TemperatureData(t1value, CType(t1type, Thermocouple)),
                                        New TemperatureData(t2value, CType(t2type, Thermocouple)),

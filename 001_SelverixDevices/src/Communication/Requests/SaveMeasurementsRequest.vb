@@ -6,7 +6,7 @@ Namespace Communication.Requests
 	''' and keeps a copy of that slice.
 	''' </summary>
 	Public Class SaveMeasurementsRequest : Inherits Request
-		Public ReadOnly Property SoundDatasets() As MeasuredDataset()
+		Public ReadOnly Property MeasuredDatasets() As MeasuredDataset()
 			Get
 				Return Me._MeasuredDatasets
 			End Get
@@ -44,9 +44,9 @@ Namespace Communication.Requests
 			Me._DestinationIndex = destinationIndex
 			Me._Length = length
 		End Sub
-		Private Shared Function ToMessage(ByVal soundLevelDataset() As MeasuredDataset, ByVal sourceIndex As Integer, ByVal destinationIndex As Integer, ByVal length As Integer) As Byte()
+		Private Shared Function ToMessage(ByVal measuredDatasets() As MeasuredDataset, ByVal sourceIndex As Integer, ByVal destinationIndex As Integer, ByVal length As Integer) As Byte()
 			' The 3-byte header plus 9 bytes per dataset. For example, 2 datasets give 21 bytes.
-			Dim PacketLEN As Integer = 3 + (length * 9)
+			Dim PacketLEN As Integer = 3 + (length * MeasuredDataset.ProtocolLength)
 			Dim pPacket(PacketLEN - 1) As Byte
 
 			Dim pIndex As Integer
@@ -58,8 +58,8 @@ Namespace Communication.Requests
 
 			pIndex = 3
 			For i As Integer = sourceIndex To length + sourceIndex - 1
-				soundLevelDataset(i).ToProtocol().CopyTo(pPacket, pIndex)
-				pIndex += 9
+				measuredDatasets(i).ToProtocol().CopyTo(pPacket, pIndex)
+				pIndex += MeasuredDataset.ProtocolLength
 			Next
 
 			Return pPacket
