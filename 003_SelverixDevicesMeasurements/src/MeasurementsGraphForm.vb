@@ -8,8 +8,8 @@ Partial Public Class MeasurementsGraphForm
 
 #Region " Properties and Private Properties "
     ''' <summary>
-    ''' Decides whether the T2 series and the legend are drawn. With the default T2, both probes are
-    ''' plotted.
+    ''' Decides whether the T2 series and the legend are drawn. With the default, Dual, both probes
+    ''' are plotted.
     ''' </summary>
     Private _MeterInput As DeviceInput = DeviceInput.Dual
     Public Property MeterInput() As DeviceInput
@@ -235,7 +235,7 @@ Partial Public Class MeasurementsGraphForm
             Dim newMeasurement As MeasuredDataset
             ' Stores a clone rather than the protocol's own instance. Only the latest reading
             ' before each tick is kept, and it is stamped with local arrival time.
-            newMeasurement = CType(CType(.NowDataset, ICloneable).Clone, MeasuredDataset)
+            newMeasurement = CType(.NowDataset.Clone, MeasuredDataset)
 
             If newMeasurement.Useful AndAlso RealtimeGraphTimer.Enabled Then
                 Me.NewRealtimeMeasurement = newMeasurement
@@ -334,8 +334,8 @@ Partial Public Class MeasurementsGraphForm
         Dim scaleX As Double
         Dim scaleY As Double
 
-        scaleX = CDbl(MeasurementsPlot.Width) / CDbl(e.MarginBounds.Width)
-        scaleY = CDbl(MeasurementsPlot.Height) / CDbl(e.MarginBounds.Height)
+        scaleX = MeasurementsPlot.Width / e.MarginBounds.Width
+        scaleY = MeasurementsPlot.Height / e.MarginBounds.Height
         ' The larger ratio makes the chart fit both dimensions at the same aspect. Plot 800x400 on
         ' margins 650x900 gives scale ≈1.23, size 650x325, y offset 288. A plot smaller than the
         ' page is enlarged.

@@ -225,7 +225,7 @@ Partial Public Class OptionsForm
         If IsOnline Then
             Me.UpdateMeterSetup()
         Else
-            If (Me.IsExitingApp) Then Me.Close()
+            If (Me.IsClosingAfterApply) Then Me.Close()
         End If
     End Sub
 
@@ -377,10 +377,10 @@ Partial Public Class OptionsForm
                     ' step.
                     RemoveHandler Me.Protocol.ResponseSetAlarmSetting, AddressOf Me.Protocol_ResponseSetAlarm
                     AddHandler Me.Protocol.ResponseSetAlarmSetting, AddressOf Me.Protocol_ResponseSetAlarm
-                    Me.Protocol.SendRequest(New SetAlarmSettingRequest(New Alarm(Me.T1HighAlarmNumericUpDown.GetValue().Value(0), _
-                                                                                 Me.T1LowAlarmNumericUpDown.GetValue().Value(0), _
-                                                                                 Me.T2HighAlarmNumericUpDown.GetValue().Value(0), _
-                                                                                 Me.T2LowAlarmNumericUpDown.GetValue().Value(0))))
+                    Me.Protocol.SendRequest(New SetAlarmSettingRequest(New Alarm(Me.T1HighAlarmNumericUpDown.GetValue().Value(TemperatureUnit.Celsius), _
+                                                                                 Me.T1LowAlarmNumericUpDown.GetValue().Value(TemperatureUnit.Celsius), _
+                                                                                 Me.T2HighAlarmNumericUpDown.GetValue().Value(TemperatureUnit.Celsius), _
+                                                                                 Me.T2LowAlarmNumericUpDown.GetValue().Value(TemperatureUnit.Celsius))))
                     Return step_
                 End If
 
@@ -388,8 +388,8 @@ Partial Public Class OptionsForm
                 If (Me.OffsetChanged) Then
                     RemoveHandler Me.Protocol.ResponseSetOffsetSettings, AddressOf Me.Protocol_ResponseSetOffset
                     AddHandler Me.Protocol.ResponseSetOffsetSettings, AddressOf Me.Protocol_ResponseSetOffset
-                    Me.Protocol.SendRequest(New SetOffsetSettingRequest(New Offset(Me.T1OffsetNumericUpDown.GetValue().Value(0), _
-                                                                                   Me.T2OffsetNumericUpDown.GetValue().Value(0))))
+                    Me.Protocol.SendRequest(New SetOffsetSettingRequest(New Offset(Me.T1OffsetNumericUpDown.GetValue().Value(TemperatureUnit.Celsius), _
+                                                                                   Me.T2OffsetNumericUpDown.GetValue().Value(TemperatureUnit.Celsius))))
                     Return step_
                 End If
 
@@ -435,7 +435,7 @@ Partial Public Class OptionsForm
             Case Else
                 ' The form closes here after OK on an online meter, once every changed setting has
                 ' been written. After Apply it stays open and is re-enabled.
-                If (Me.IsExitingApp) Then
+                If (Me.IsClosingAfterApply) Then
                     Me.Close()
                 Else
                     Me.Status = MyStatus.Normal
@@ -738,7 +738,7 @@ NextStep:
         End If
     End Sub
 
-    Private Sub MeterAutoRecordCheckBox_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles MeterAutoLoggingCheckBox.CheckedChanged
+    Private Sub MeterAutoLoggingCheckBox_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles MeterAutoLoggingCheckBox.CheckedChanged
         Me.MeterAutoLoggingGroupBox.Enabled = Me.MeterAutoLoggingCheckBox.Checked
     End Sub
 #End Region
@@ -855,9 +855,9 @@ NextStep:
 
         ' One range per unit, in the order Celsius, Fahrenheit, Kelvin, each converted from the
         ' Celsius limits so all three cover the same span.
-        Dim tempRanges = New Range(Of Decimal)() {New Range(Of Decimal)(-2999.9D, 2999.9D), _
-                                                    New Range(Of Decimal)(TemperatureValue.CelsiusToFahrenheit(-2999.9), TemperatureValue.CelsiusToFahrenheit(2999.9)), _
-                                                    New Range(Of Decimal)(TemperatureValue.CelsiusToKelvin(-2999.9), TemperatureValue.CelsiusToKelvin(2999.9))}
+        Dim tempRanges = New Range(Of Decimal)() {New Range(Of Decimal)(TemperatureValue.MinValue, TemperatureValue.MaxValue), _
+                                                    New Range(Of Decimal)(TemperatureValue.CelsiusToFahrenheit(TemperatureValue.MinValue), TemperatureValue.CelsiusToFahrenheit(TemperatureValue.MaxValue)), _
+                                                    New Range(Of Decimal)(TemperatureValue.CelsiusToKelvin(TemperatureValue.MinValue), TemperatureValue.CelsiusToKelvin(TemperatureValue.MaxValue))}
 
         Me.T1HighAlarmNumericUpDown.ValueRange = tempRanges
         Me.T1HighAlarmNumericUpDown.Unit = My.Settings.Unit
@@ -1001,12 +1001,12 @@ NextStep:
     Private Sub OkButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OkButton.Click
         ' Set before Apply, so the online write sequence or the offline branch closes the form
         ' when done.
-        Me.IsExitingApp = True
+        Me.IsClosingAfterApply = True
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
 
         Me.Apply()
     End Sub
-    Private IsExitingApp As Boolean
+    Private IsClosingAfterApply As Boolean
     Private Sub CancelButton__Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CancelButton_.Click
         Me.Close()
     End Sub
