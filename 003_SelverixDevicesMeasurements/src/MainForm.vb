@@ -12,7 +12,7 @@ Imports Selverix.Painting
 Partial Public Class MainForm
     ''' <summary>
     ''' The member order is the index into MeterButton.Symbol and ButtonImage: POWER is 0 and T1T2
-    ''' is 6. TotalMember is 7 and FinalMember is 6, matching the 0 To 6 loops.
+    ''' is 6. TotalMember is 7 and FinalMember is 6, the bound of the key loops.
     ''' </summary>
     Private Enum MeterKey
         [POWER]
@@ -302,8 +302,8 @@ Partial Public Class MainForm
         ' Seven images, one per MeterKey. MeterButtonText and MeterButtonLocation must each have
         ' at least seven entries. The images must exist before KeysPanel paints, because
         ' KeysPanel_Paint reads them.
-        ReDim ButtonImage(6)
-        For i As Integer = 0 To 6
+        ReDim ButtonImage(MeterKey.FinalMember)
+        For i As Integer = 0 To MeterKey.FinalMember
             ButtonImage(i) = Selverix.Devices.Button.GetButtonImage(MeterButtonText(i), KeysPanel.Font, Color.Black, MeterButtonLocation(i).X, MeterButtonLocation(i).Y, MeterButtonSize.Width, MeterButtonSize.Height, ButtonStyle.WindowsStandard)
         Next
         MeterButton = New Selverix.Devices.Button(KeysPanel, ButtonImage)
@@ -459,8 +459,8 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub Protocol_ResponseNowMeasurement(ByVal sender As Object, ByVal e As Selverix.Communication.Responses.ResponseEventArgs)
         ControlHelper.UIThread(Me, Sub()
-                                       Dim now_data As MeasuredDataset = DirectCast(DirectCast(e.Response, NowMeasurementResponse).NowDataset.Clone, MeasuredDataset)
-                                       If now_data.Useful Then
+                                       Dim nowDataset As MeasuredDataset = DirectCast(DirectCast(e.Response, NowMeasurementResponse).NowDataset.Clone, MeasuredDataset)
+                                       If nowDataset.Useful Then
                                            Me.ShowMeterDateTime(Date.Now)
                                        End If
                                    End Sub)
@@ -493,8 +493,7 @@ Partial Public Class MainForm
         MeterInputComboBox.Visible = False
         InitMeterGraphics()
         Me.Location = New Point((My.Computer.Screen.Bounds.Width - Width) \ 2, (My.Computer.Screen.Bounds.Height - Height) \ 2)
-        Dim AsmInfo As String = Selverix.Devices.Text.MainFormTitle
-        Text = String.Format("{0} {1}.{2}.{3:d2}", AsmInfo, My.Application.Info.Version.Major, My.Application.Info.Version.Minor, My.Application.Info.Version.Revision)
+        Text = String.Format("{0} {1}.{2}.{3:d2}", Selverix.Devices.Text.MainFormTitle, My.Application.Info.Version.Major, My.Application.Info.Version.Minor, My.Application.Info.Version.Revision)
 
         ' A negative saved X is treated as no saved position, so a window saved left of the
         ' primary screen is not restored.
@@ -542,10 +541,9 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Despite the name, this handles ResizeEnd, which also fires after the window is dragged, so
-    ''' the position is saved after a move.
+    ''' ResizeEnd also fires after the window is dragged, so the position is saved after a move.
     ''' </summary>
-    Private Sub MainForm_ResizeBegin(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ResizeEnd
+    Private Sub MainForm_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ResizeEnd
         My.Settings.MainFormLocation = Location
     End Sub
 
@@ -553,7 +551,7 @@ Partial Public Class MainForm
     ''' Runs every 200 ms while online. A command is skipped while one of the same kind is still
     ''' being sent, so a meter slower than 200 ms does not build up a backlog.
     ''' </summary>
-    Private Sub QueryMeterDataTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles QueryNowMeasurementTimer.Tick
+    Private Sub QueryNowMeasurementTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles QueryNowMeasurementTimer.Tick
         If Meter.IsOnline Then
             If Not Meter.Protocol.IsSendingRequest(RequestCommand.QueryNowMeasurement) Then
                 Meter.Protocol.SendRequest(New Selverix.Devices.Communication.Requests.Request(RequestCommand.QueryNowMeasurement))
@@ -577,7 +575,7 @@ Partial Public Class MainForm
     ''' main menu item's event opens or closes the chart, so each toggle acts once. Setting Checked
     ''' to its current value raises nothing, which ends the chain.
     ''' </summary>
-    Private Sub ViewGraphToolStripMenuItem_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles ViewChartToolStripMenuItem.CheckedChanged, ViewChartToolStripButton.CheckedChanged, ViewChart2ToolStripMenuItem.CheckedChanged
+    Private Sub ViewChartToolStripMenuItem_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles ViewChartToolStripMenuItem.CheckedChanged, ViewChartToolStripButton.CheckedChanged, ViewChart2ToolStripMenuItem.CheckedChanged
         Dim view As Boolean = sender.Checked
         ViewChartToolStripMenuItem.Checked = view
         ViewChart2ToolStripMenuItem.Checked = view
@@ -887,16 +885,15 @@ Partial Public Class MainForm
     ''' For example, a 40x30 button at (10,10) gets the rectangle (6,6,46,36).
     ''' </summary>
     Private Sub KeysPanel_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles KeysPanel.Paint
-        Dim Panel As Panel = DirectCast(sender, Panel)
         e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
         Dim path As Drawing2D.GraphicsPath
         Dim rect As Rectangle
         Dim radius As Integer = 5
         Dim offset As Integer = 4
 
-        For i As Integer = 0 To 6
+        For i As Integer = 0 To MeterKey.FinalMember
             If ButtonImage(i) IsNot Nothing AndAlso ButtonImage(i).Visible Then
-                rect = New Rectangle(ButtonImage(i).Location.X - 4, ButtonImage(i).Location.Y - 4, MeterButtonSize.Width + offset + 2, MeterButtonSize.Height + offset + 2)
+                rect = New Rectangle(ButtonImage(i).Location.X - offset, ButtonImage(i).Location.Y - offset, MeterButtonSize.Width + offset + 2, MeterButtonSize.Height + offset + 2)
                 path = RoundRect.GetPath(rect, radius)
 
                 e.Graphics.FillPath(Brushes.DimGray, path)

@@ -6,7 +6,7 @@ Imports Selverix.Devices
 ''' column and can open a time graph of the same readings.
 ''' </summary>
 Public Class MeasurementsListForm
-    Private Class SoundDataListItemSorter
+    Private Class MeasurementsListItemSorter
         Inherits ListViewItemSorter(Of KeyValuePair(Of Integer, MeasuredDataset))
 
         Public Sub New()
