@@ -1,5 +1,5 @@
 ' STAND-IN for the meter device (the two-probe thermocouple thermometer). It answers the meter's
-' serial protocol, as 001_SelverixDevices reads it, over loopback TCP: the Winsoft.ComPort
+' serial protocol, as SelverixDevices reads it, over loopback TCP: the Winsoft.ComPort
 ' stand-in carries the program's bytes here. It keeps real state (logged records, clock, alarm,
 ' offset and auto-record settings, readings, keys and LCD) and encodes it with the project's own
 ' encoders. Program.vb runs it from the command line; the tests start it in-process.
