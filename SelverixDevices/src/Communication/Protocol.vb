@@ -17,22 +17,23 @@ Public Class Protocol
         MyBase.New(New Communication.Responses.Response)
 
 
-        ' Changing any of these changes link settings that the meter must match.
+        ' The numeric casts pick Winsoft.ComPort enum members by their value. Changing any of them
+        ' changes link settings that the meter must match.
         With Me.SerialPort
 
             .BaudRate = 19200
 
-            .Parity = Winsoft.ComPort.Parity.Odd
+            .Parity = CType(1, Winsoft.ComPort.Parity)
 
-            .DataBits = Winsoft.ComPort.DataBits.Bits8
+            .DataBits = CType(5, Winsoft.ComPort.DataBits)
 
-            .StopBits = Winsoft.ComPort.StopBits.OneAndHalf
+            .StopBits = CType(1, Winsoft.ComPort.StopBits)
 
-            .FlowControl.Dtr = Winsoft.ComPort.DtrControl.Handshake
+            .FlowControl.Dtr = CType(2, Winsoft.ComPort.DtrControl)
 
-            .FlowControl.Rts = Winsoft.ComPort.RtsControl.Handshake
+            .FlowControl.Rts = CType(2, Winsoft.ComPort.RtsControl)
 
-            .FlowControl.XOnXOff = Winsoft.ComPort.XOnXOffControl.Enable
+            .FlowControl.XOnXOff = CType(1, Winsoft.ComPort.XOnXOffControl)
 
         End With
 
