@@ -239,7 +239,7 @@ Namespace Communication
         ''' <summary>
         ''' Runs on a thread-pool thread, not the UI thread.
         ''' </summary>
-        Private Sub WaitResponseTimer_Tick(ByVal sender As Object, ByVal e As Timers.ElapsedEventArgs) Handles WaitResponseTimer.Elapsed
+        Private Sub WaitResponseTimer_Elapsed(ByVal sender As Object, ByVal e As Timers.ElapsedEventArgs) Handles WaitResponseTimer.Elapsed
             If Interlocked.CompareExchange(SyncResponseTimer, &H1, &H0) = 0 Then
                 ResponseTimeoutThread = Thread.CurrentThread
                 OnResponseTimeout()
