@@ -51,6 +51,7 @@ Public Class LogFileTests
         Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.DefaultThreadCurrentCulture
         Dim file = WriteLog(Sub(w) Array.ForEach(records, Sub(r) r.Write(w)))
         Dim saved = Path.Combine(Path.GetTempPath(), "saved-" & Guid.NewGuid().ToString("N") & ".csv")
+        Dim dual = WriteLog(Sub(w) Harness.Records(3).ForEach(Sub(r) r.Write(w)))
         Try
             WithMainWindow(New MeasuredDataset() {},
                 Sub(main, meter, lines)
@@ -70,6 +71,17 @@ Public Class LogFileTests
                     Using watch As New ModalWatch(15000, AddressOf IsFileDialog, Sub(f) AnswerFileDialog(f, saved))
                         Item(list, "SaveToolStripButton").PerformClick()
                     End Using
+
+                    ' A two-probe log opened into the list it shows brings the two-probe columns.
+                    Using watch As New ModalWatch(15000, AddressOf IsFileDialog, Sub(f) AnswerFileDialog(f, dual))
+                        Item(list, "OpenToolStripButton").PerformClick()
+                    End Using
+                    Assert.Same(list, MeasurementsGetter.MeasurementsListForm)
+                    Assert.Equal(6, view.Columns.Count)
+                    Assert.Equal("1 2 3", numbers())
+                    Assert.All(view.Columns.Cast(Of ColumnHeader)(), Sub(c) Assert.True(c.Width >= TextRenderer.MeasureText(c.Text, view.Font).Width, c.Text))
+                    Raise(view, "OnColumnClick", New ColumnClickEventArgs(view.Columns.Cast(Of ColumnHeader)().First(Function(c) CInt(c.Tag) = 4).Index))
+                    Assert.Equal("3 2 1", numbers())
                     list.Close()
                 End Sub)
 
@@ -90,6 +102,7 @@ Public Class LogFileTests
             Threading.Thread.CurrentThread.CurrentCulture = culture
             IO.File.Delete(file)
             IO.File.Delete(saved)
+            IO.File.Delete(dual)
         End Try
     End Sub
 

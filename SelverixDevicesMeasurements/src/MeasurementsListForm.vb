@@ -155,6 +155,9 @@ Public Class MeasurementsListForm
 
     Private IsInitialized As Boolean = False
     Public Sub SetMeasurements(ByVal datasets As List(Of MeasuredDataset))
+        ' Mono sizes a -2 column width by measuring the rows, and an empty virtual list on screen
+        ' has none to measure: the list is laid out once, at EndUpdate, when the new rows are in.
+        MeasurementsListView.BeginUpdate()
         ' One unusable T2 reading switches the whole log to single input, and every T2 is marked
         ' unusable so graphs and lists treat them alike.
         If datasets.Any(Function(s) s.T2.Useless) Then
@@ -175,6 +178,7 @@ Public Class MeasurementsListForm
         ' one-based.
         MeasurementsListItems = datasets.Select(Function(dataset, index) New KeyValuePair(Of Integer, MeasuredDataset)(index, dataset)).ToList
         SortMeasurementsList()
+        MeasurementsListView.EndUpdate()
     End Sub
 
     Private Sub SortMeasurementsList()
@@ -241,6 +245,9 @@ Public Class MeasurementsListForm
                 Next
             End If
 
+            ' The helper being replaced would otherwise store the new columns' widths in its old
+            ' settings collections.
+            If ListHelper IsNot Nothing Then ListHelper.Detach()
             ListHelper = New DatasetListViewHelper(Of KeyValuePair(Of Integer, MeasuredDataset))(MeasurementsListView, names, My.Settings.ListColumnWidth, My.Settings.ListItemDisplayOrder, My.Settings.ListItemVisible)
 
             MeasurementsListView.VirtualListSize = 0

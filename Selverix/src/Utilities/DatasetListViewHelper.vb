@@ -127,6 +127,13 @@ Namespace Utilities
             AddHandler Me.ListView.ColumnWidthChanged, AddressOf Me.ListView_ColumnWidthChanged
         End Sub
 
+        ''' <summary>
+        ''' Stops storing resizes, for a helper that another one replaces on the same list.
+        ''' </summary>
+        Public Sub Detach()
+            RemoveHandler Me.ListView.ColumnWidthChanged, AddressOf Me.ListView_ColumnWidthChanged
+        End Sub
+
         Private Function GetListColumnName(ByVal listColumn As Integer, ByVal sortColumn As Integer, ByVal sortOrder As SortOrder) As String
             If listColumn <> sortColumn Then
                 Return ListColumnNames(listColumn)
